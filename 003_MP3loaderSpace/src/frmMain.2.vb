@@ -49,7 +49,7 @@ Partial Friend Class frmMain
     Friend WithEvents btnPlay As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnSetting As System.Windows.Forms.ToolStripButton
 
-    Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         dcbRemovable.ReloadDrives()
         ' Drives are loaded once at once, then polled every 2000 ms.
         dcbRemovable.ReloadInterval = 2000
@@ -74,12 +74,12 @@ Partial Friend Class frmMain
         Application.DoEvents()
     End Sub
 
-    Private Sub frmMain_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub frmMain_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
         ' settings
         SaveSettings()
     End Sub
 
-    Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim progdir, cmd As String, xcl() As String
         Dim VER As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
         ' Only major.minor.build appear in the title; the revision part is left out.
@@ -118,11 +118,11 @@ Partial Friend Class frmMain
         If cmd <> "/systray" Then
             If IsFile(cmd) Then xmlDisk = cmd
         End If
-        ZJShareMem.Open("ZJS")
+        ZJShareMem.Open("NORNENEX")
         timZJS.Enabled = True
     End Sub
 
-    Private Sub frmMain_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub frmMain_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Resize
         ' Layout is skipped while minimized, because the tiny window size would give negative
         ' widths.
         If Me.WindowState = FormWindowState.Minimized Then

@@ -517,13 +517,13 @@ Partial Friend Class frmMain
         Next
 
     End Function
-    Private Sub tvwRD_AfterSelect(sender As Object, e As TreeViewEventArgs)
+    Private Sub tvwRD_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles tvwRD.AfterSelect
         ' zvýrazníme text disku
         checkRDSelect()
         ' vylistování obsahu složky
         getRFiles()
     End Sub
-    Private Sub tvwRD_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub tvwRD_MouseUp(sender As Object, e As MouseEventArgs) Handles tvwRD.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right And tvwRD.Nodes.Count <> 0 Then cmsRfolders.Show(tvwRD, New Point(e.X - 10, e.Y - 10))
     End Sub
     Private Sub getRFiles()
@@ -614,7 +614,7 @@ Partial Friend Class frmMain
         End If
 
     End Sub
-    Private Sub tvwRD_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub tvwRD_KeyDown(sender As Object, e As KeyEventArgs) Handles tvwRD.KeyDown
         ' Mazání adresáře z RD stisknutím klávesy DELETE
         If e.KeyCode = Keys.Delete And tvwRD.Nodes.Count > 0 Then delRDir()
     End Sub

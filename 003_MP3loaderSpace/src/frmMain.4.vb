@@ -6,15 +6,15 @@ Partial Friend Class frmMain
     Friend WithEvents tvwRD As System.Windows.Forms.TreeView
 
     Private strin As String
-    Private NR As String
-    Private Color1 As Color
-    Private Color2 As Color
-    Private Color3 As Color
+    Private NR As String = vbNewLine
+    Private Color1 As Color = Color.FromArgb(128, 128, 255)
+    Private Color2 As Color = Color.FromArgb(17, 190, 204)
+    Private Color3 As Color = Color.Red
     Private drSet As SettingDataSet.tabSettingRow
     Private LastSerial As Long
     Private currDrive As UserDrive
     Private SizeOfDir As Long
-    Private CountSelection As Boolean
+    Private CountSelection As Boolean = True
     Private lsvMP3sortState As Integer
     Public Trans As TransFiles
     Public bLge As Boolean
@@ -262,13 +262,13 @@ Partial Friend Class frmMain
         If Not IsNothing(tvwRD.SelectedNode) Then tvwRD.SelectedNode.BeginEdit()
     End Sub
 
-    Private Sub tvwRD_BeforeLabelEdit(sender As Object, e As NodeLabelEditEventArgs)
+    Private Sub tvwRD_BeforeLabelEdit(sender As Object, e As NodeLabelEditEventArgs) Handles tvwRD.BeforeLabelEdit
         Dim TeggNode As TagNode = CType(e.Node.Tag, TagNode)
         ' Only folders with Index 2 can be renamed.
         If Not TeggNode.Index = 2 Then e.CancelEdit = True
     End Sub
 
-    Private Sub tvwRD_AfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs)
+    Private Sub tvwRD_AfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs) Handles tvwRD.AfterLabelEdit
         ' Rejects an empty label or one with characters that fixName would change.
         If Not fixName(e.Label, True) = e.Label Or e.Label = "" Then
             e.CancelEdit = True
@@ -293,12 +293,12 @@ Partial Friend Class frmMain
         Next
     End Sub
 
-    Private Sub lvwRD_ColumnWidthChanged(sender As Object, e As ColumnWidthChangedEventArgs)
+    Private Sub lvwRD_ColumnWidthChanged(sender As Object, e As ColumnWidthChangedEventArgs) Handles lvwRD.ColumnWidthChanged
         ' Keeps the local file list's column widths in step with this list.
         flvLocal.SetColumnWidth(e.ColumnIndex, lvwRD.Columns(e.ColumnIndex).Width)
     End Sub
 
-    Private Sub lvwRD_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub lvwRD_MouseUp(sender As Object, e As MouseEventArgs) Handles lvwRD.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right And lvwRD.SelectedItems.Count > 0 Then
             MenuItemSelAll(miRDSelAll, IIf(lvwRD.SelectedItems.Count = lvwRD.Items.Count, True, False))
             ' A drive named "OffLine disk" is read-only: nothing can be copied from it or played.
@@ -334,7 +334,7 @@ Partial Friend Class frmMain
         Next
     End Sub
 
-    Private Sub lvwRD_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs)
+    Private Sub lvwRD_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs) Handles lvwRD.ItemSelectionChanged
         If Not CountSelection Then Exit Sub
         Dim ListItemsLen As Long
         With lvwRD
@@ -361,7 +361,7 @@ Partial Friend Class frmMain
         End With
     End Sub
 
-    Private Sub lvwRD_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub lvwRD_KeyDown(sender As Object, e As KeyEventArgs) Handles lvwRD.KeyDown
         If e.KeyCode = Keys.Delete And lvwRD.Items.Count > 0 Then
             DelRFiles()
         End If
@@ -384,7 +384,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Sub lvwRD_ColumnClick(sender As Object, e As ColumnClickEventArgs)
+    Private Sub lvwRD_ColumnClick(sender As Object, e As ColumnClickEventArgs) Handles lvwRD.ColumnClick
         ' Cycles through states 0 and 1, which are passed to the comparer; at 2 the sorter is
         ' cleared and getRFiles reloads the list in its unsorted order, and the state restarts at
         ' -1 so the next click gives 0.
@@ -402,7 +402,7 @@ Partial Friend Class frmMain
         If lvwRD.SelectedItems.Count <> 0 Then lvwRD.SelectedItems(0).BeginEdit()
     End Sub
 
-    Private Sub lvwRD_AfterLabelEdit(sender As Object, e As LabelEditEventArgs)
+    Private Sub lvwRD_AfterLabelEdit(sender As Object, e As LabelEditEventArgs) Handles lvwRD.AfterLabelEdit
         If Not fixName(e.Label, True) = e.Label Or e.Label = "" Then
             e.CancelEdit = True
             Exit Sub
@@ -471,11 +471,11 @@ Partial Friend Class frmMain
         folderToLocal()
     End Sub
 
-    Private Sub cmdDnFold_Click(sender As Object, e As EventArgs)
+    Private Sub cmdDnFold_Click(sender As Object, e As EventArgs) Handles cmdDnFold.Click
         folderToLocal()
     End Sub
 
-    Private Sub cmdDnFile_Click(sender As Object, e As EventArgs)
+    Private Sub cmdDnFile_Click(sender As Object, e As EventArgs) Handles cmdDnFile.Click
         filesToLocal()
     End Sub
 

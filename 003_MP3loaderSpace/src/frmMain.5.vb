@@ -7,11 +7,11 @@ Partial Friend Class frmMain
     Dim xmlDisk As String
     Dim xmlSetting As String
 
-    Public dsSetting As SettingDataSet
+    Public dsSetting As New SettingDataSet
 
     'Drive informations
     Private LastModel As String
-    Private memFilter As String
+    Private memFilter As String = "*.*"
 
     Private dsNode As NodeDataSet
 
@@ -89,7 +89,7 @@ Partial Friend Class frmMain
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub cmdUpFold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUpFold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpFold.Click
         AddLFolderToRD()
     End Sub
 
@@ -218,7 +218,7 @@ Partial Friend Class frmMain
         AddFiles("selected")
     End Sub
 
-    Private Sub cmdUpFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUpFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpFile.Click
         AddFiles("selected")
     End Sub
 
@@ -334,7 +334,7 @@ Partial Friend Class frmMain
 
 #End Region
 
-    Private Sub cmdFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFilter.Click
         Dim strFilter As String = InputBox(IIf(bLge, "Vložte filtr souborů, například", "Enter file filter for example") & ": *.mp3" & NR & IIf(bLge, "Pro všechny soubory stačí napsat", "For all files type only") & ": *", IIf(bLge, "Rychlý filtr souborů", "Quick File Filter"), memFilter)
         If strFilter = "" Then Exit Sub
         memFilter = strFilter

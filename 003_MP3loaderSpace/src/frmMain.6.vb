@@ -88,7 +88,7 @@ Partial Friend Class frmMain
         Return NotEmpty
     End Function
 
-    Private Sub lblMax_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lblMax_Click(sender As System.Object, e As System.EventArgs) Handles lblMax.Click
         Dim dCap As Long
         Dim tCap As String
         Dim Title As String
@@ -241,11 +241,11 @@ XX:     Return Creturn
 
 #Region "Sections: MENU, LABELS, TEXTBOXES, GRIDS, etc.NR: menu = context menu"
 
-    Private Sub miClose_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub miClose_Click(sender As System.Object, e As System.EventArgs) Handles miClose.Click
         Me.Close()
     End Sub
 
-    Private Sub miShow_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub miShow_Click(sender As System.Object, e As System.EventArgs) Handles miShow.Click
         ReStart()
     End Sub
     Private Sub Sleep()
@@ -267,11 +267,11 @@ XX:     Return Creturn
     End Sub
 
 
-    Private Sub NotifyIcon_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub NotifyIcon_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Left Then ReStart()
     End Sub
 
-    Private Sub timNORNENEX_Tick(sender As System.Object, e As System.EventArgs)
+    Private Sub timNORNENEX_Tick(sender As System.Object, e As System.EventArgs) Handles timZJS.Tick
         Dim data As String
         Try
             If ZJShareMem.DataExists Then
@@ -283,7 +283,7 @@ XX:     Return Creturn
             End If
         Catch
             ' Any failure reading shared memory stops polling for the rest of the session.
-            timNORNENEX.Enabled = False
+            timZJS.Enabled = False
         End Try
 
     End Sub

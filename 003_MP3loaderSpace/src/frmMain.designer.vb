@@ -1,5 +1,18 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -872,4 +885,36 @@ Partial Class frmMain
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents lblUsed As System.Windows.Forms.Label
+    Friend WithEvents lblFree As System.Windows.Forms.Label
+    Friend WithEvents lblReady As System.Windows.Forms.Label
+    Friend WithEvents lblMax As System.Windows.Forms.Label
+    Friend WithEvents lblMin As System.Windows.Forms.Label
+    Friend WithEvents cmdFilter As System.Windows.Forms.Button
+    Friend WithEvents cmdUpFile As System.Windows.Forms.Button
+    Friend WithEvents cmdDnFile As System.Windows.Forms.Button
+    Friend WithEvents cmdDnFold As System.Windows.Forms.Button
+    Friend WithEvents cmdUpFold As System.Windows.Forms.Button
+    Friend WithEvents frePercent As System.Windows.Forms.GroupBox
+    Friend WithEvents freGraf As System.Windows.Forms.GroupBox
+    Friend WithEvents pLine As System.Windows.Forms.Label
+    Friend WithEvents ShapeFree As System.Windows.Forms.Label
+    Friend WithEvents ShapeReady As System.Windows.Forms.Label
+    Friend WithEvents ShapeUsed As System.Windows.Forms.Label
+    Friend WithEvents freRD As System.Windows.Forms.GroupBox
+    Friend WithEvents freRF As System.Windows.Forms.GroupBox
+    Friend WithEvents freLD As System.Windows.Forms.GroupBox
+    Friend WithEvents freLF As System.Windows.Forms.GroupBox
+    Friend WithEvents imgTree As System.Windows.Forms.ImageList
+    Friend WithEvents NotifyIcon As System.Windows.Forms.NotifyIcon
+    Friend WithEvents mnuSysTray As System.Windows.Forms.ContextMenu
+    Friend WithEvents miShow As System.Windows.Forms.MenuItem
+    Friend WithEvents miClose As System.Windows.Forms.MenuItem
+    Friend WithEvents timZJS As System.Windows.Forms.Timer
+    Friend WithEvents gbxReading As System.Windows.Forms.GroupBox
+    Friend WithEvents lblReading As System.Windows.Forms.Label
+    Friend WithEvents rPan As System.Windows.Forms.Panel
+    Friend WithEvents muPan As System.Windows.Forms.Panel
+    Friend WithEvents mdPan As System.Windows.Forms.Panel
 End Class

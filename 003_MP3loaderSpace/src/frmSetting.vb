@@ -177,10 +177,10 @@ Friend Class frmSetting
     End Function
     'nahraje zaznamy
     Private Sub LoadSetting()
-        ' Checked only when the Run value equals this executable's path plus " -systray", ignoring
+        ' Checked only when the Run value equals this executable's path plus " /systray", ignoring
         ' case. Any other value leaves the box unchecked and is replaced on Apply.
         Me.chkStart.Checked = IIf(clsELVIVEXRegistry.QueryRegValue(2, RegPath, "MP3Loader", "").ToLower() = _
-                    Application.ExecutablePath.ToLower() & " -systray", True, False)
+                    Application.ExecutablePath.ToLower() & " /systray", True, False)
 
         Me.chkUpdate.Checked = drSet.AutoUpdate
         Me.rbnLastFolder.Checked = drSet.LastFolder
@@ -211,7 +211,7 @@ Friend Class frmSetting
             clsELVIVEXRegistry.DeleteValue(2, RegPath, "MP3Loader")
         End If
         If Me.chkStart.Checked Then
-            clsELVIVEXRegistry.CreateValue(2, RegPath, "MP3Loader", Application.ExecutablePath & " -systray")
+            clsELVIVEXRegistry.CreateValue(2, RegPath, "MP3Loader", Application.ExecutablePath & " /systray")
         End If
         ' The other settings were already written into drSet by the control handlers. Apply only
         ' adds AutoUpdate and sets the flag, and this form does not restore the row on Cancel.
