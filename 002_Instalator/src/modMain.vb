@@ -35,11 +35,11 @@ Module modMain
     Public Const NR As String = vbNewLine
     Public Const Email As String = "mailto:author@contoso.example"
     Public Const VBpage As String = "http://vb.contoso.example"
-    Public Const Company As String = "contoso"
+    Public Const Company As String = "norlalor"
     Public InstallPath As String
     ''' <summary>
     ''' Built once when the module initialises, with no trailing backslash, e.g. Documents folder
-    ''' &amp; "\contoso".
+    ''' &amp; "\norlalor".
     ''' </summary>
     Public DatabasePath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\" & Company
     Public SettingPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & Company

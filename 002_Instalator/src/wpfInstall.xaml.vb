@@ -45,7 +45,7 @@ Partial Public Class wpfInstall
     Private Sub wMain_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         ' UBound above 0 means at least two processes share this name, counting this one. A second
         ' instance ends here, before the shared memory is created.
-        If vb.UBound(Diagnostics.Process.GetProcessesByName(Diagnostics.Process.GetCurrentProcess.ProcessName)) > 0 Then End
+        If vb.UBound(System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName)) > 0 Then End
         ZJShareMem = New SharedMemory
 
         'ikona instalace

@@ -29,7 +29,7 @@ Public Class wpfUninstall
             imgIcon.Source = CType(System.Windows.Application.Current.FindResource(App.SafeName), System.Windows.Media.ImageSource)
         End If
 
-        ZJShareMem.Open("ZJS")
+        ZJShareMem.Open("NORNENEX")
         Me.Title = " Odinstalace - " & App.Name & " " & App.Version
 
         lblMadeBy.Text &= " " & mySystem.sAppVersion
@@ -38,8 +38,8 @@ Public Class wpfUninstall
         ' The search order is the HKLM uninstall key, then the HKCU key, then the installer's own
         ' folder. The branches are empty because CheckInstallDir sets InstallPath and txtInstall
         ' itself, and the first match stops the search.
-        If CheckInstallDir(myRegister.QueryRegValue(RegistryHive.LocalMachine, RegPathUninstall, "InstallLocation", "")) Then
-        ElseIf CheckInstallDir(myRegister.QueryRegValue(RegistryHive.CurrentUser, RegPathUninstall, "InstallLocation", "")) Then
+        If CheckInstallDir(myRegister.QueryRegValue(4, RegPathUninstall, "InstallLocation", "")) Then
+        ElseIf CheckInstallDir(myRegister.QueryRegValue(2, RegPathUninstall, "InstallLocation", "")) Then
         ElseIf CheckInstallDir(myFile.Path(InstExeFullPath)) Then
         End If
 
@@ -292,7 +292,7 @@ Public Class wpfUninstall
         End If
 
         'Informuje ostatní instance o zavření programu
-        ZJShareMem.Put("ZJS:" & App.SafeName & ":" & "EXIT")
+        ZJShareMem.Put("NORNENEX:" & App.SafeName & ":" & "EXIT")
     End Sub
 
     Private arrDatabaze As New ArrayList
@@ -532,7 +532,7 @@ Public Class wpfUninstall
             ShowInfo("Probíhá čištění registru")
             ' The hive follows the current admin role, although detection looked in both HKLM and
             ' HKCU.
-            myRegister.DeleteRegKey(If(mySystem.AdminRole = True, RegistryHive.LocalMachine, RegistryHive.CurrentUser), RegPathUninstall, True)
+            myRegister.DeleteRegKey(If(mySystem.AdminRole = True, 4, 2), RegPathUninstall, True)
 
             progress += 1
             worker.ReportProgress(progress / TotalSteps * 100)
