@@ -38,10 +38,15 @@ Public Class myFile
         IO.File.Copy(Source, Target, True)
     End Sub
 
-    ''' <summary>Unpacks File from the zip "File.zip" embedded in the installer to Target.</summary>
+    ''' <summary>
+    ''' Unpacks the zip "File.zip" embedded in the installer: File to Target, and the files that it
+    ''' carries (its config and libraries) beside Target.
+    ''' </summary>
     Public Shared Sub Decompress(ByVal File As String, ByVal Target As String)
         Using zip As New ZipArchive(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Instalator." & File & ".zip"))
-            zip.Entries(0).ExtractToFile(Target, True)
+            For Each entry As ZipArchiveEntry In zip.Entries
+                entry.ExtractToFile(If(entry.Name = File, Target, IO.Path.Combine(IO.Path.GetDirectoryName(Target), entry.Name)), True)
+            Next
         End Using
     End Sub
 

@@ -286,8 +286,8 @@ Partial Public Class DriveComboBox
             Drive.Name = d.VolumeLabel
             Drive.Format = d.DriveFormat
             Root = Drive.Letter & ":\"
-            VolumeNameBuffer = Nothing
-            FileSystemName = Nothing
+            VolumeNameBuffer = Space(255)
+            FileSystemName = Space(255)
             GetVolumeInformation(Root, VolumeNameBuffer, 255, Drive.Serial, 0, 0, FileSystemName, 255)
         End If
 

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The program's settings, one row of table tabSetting, written and read as XML. The defaults are
 ''' those of a first start: the window's minimum size, the designer's column widths and filters,
-''' and an offline disk of 509 MB at 1024000 bytes a MB.
+''' and an offline disk of 509 MB at 1024000 bytes a MB. A text column that holds no value reads
+''' as empty.
 ''' </summary>
 Public Class SettingDataSet
     Inherits DataSet
@@ -68,7 +69,7 @@ Public Class SettingDataSet
         End Sub
         Public Property Version() As String
             Get
-                Return Me("Version")
+                Return If(IsNull("Version"), "", Me("Version"))
             End Get
             Set(ByVal value As String)
                 Me("Version") = value
@@ -95,7 +96,7 @@ Public Class SettingDataSet
 
         Public Property StartFolder() As String
             Get
-                Return Me("StartFolder")
+                Return If(IsNull("StartFolder"), "", Me("StartFolder"))
             End Get
             Set(ByVal value As String)
                 Me("StartFolder") = value
@@ -104,7 +105,7 @@ Public Class SettingDataSet
 
         Public Property DefaultFolder() As String
             Get
-                Return Me("DefaultFolder")
+                Return If(IsNull("DefaultFolder"), "", Me("DefaultFolder"))
             End Get
             Set(ByVal value As String)
                 Me("DefaultFolder") = value
@@ -122,7 +123,7 @@ Public Class SettingDataSet
 
         Public Property RootFolder() As String
             Get
-                Return Me("RootFolder")
+                Return If(IsNull("RootFolder"), "", Me("RootFolder"))
             End Get
             Set(ByVal value As String)
                 Me("RootFolder") = value
@@ -131,7 +132,7 @@ Public Class SettingDataSet
 
         Public Property DiskFilters() As String
             Get
-                Return Me("DiskFilters")
+                Return If(IsNull("DiskFilters"), "", Me("DiskFilters"))
             End Get
             Set(ByVal value As String)
                 Me("DiskFilters") = value
@@ -140,7 +141,7 @@ Public Class SettingDataSet
 
         Public Property LocalFilters() As String
             Get
-                Return Me("LocalFilters")
+                Return If(IsNull("LocalFilters"), "", Me("LocalFilters"))
             End Get
             Set(ByVal value As String)
                 Me("LocalFilters") = value
@@ -149,7 +150,7 @@ Public Class SettingDataSet
 
         Public Property PlayerPath() As String
             Get
-                Return Me("PlayerPath")
+                Return If(IsNull("PlayerPath"), "", Me("PlayerPath"))
             End Get
             Set(ByVal value As String)
                 Me("PlayerPath") = value
@@ -212,7 +213,7 @@ Public Class SettingDataSet
 
         Public Property LastDiskPath() As String
             Get
-                Return Me("LastDiskPath")
+                Return If(IsNull("LastDiskPath"), "", Me("LastDiskPath"))
             End Get
             Set(ByVal value As String)
                 Me("LastDiskPath") = value
