@@ -3,7 +3,8 @@
    stat's st_dev (the name buffers are left as given); returns 0 and leaves the serial alone where the root
    does not exist.
    GetPrivateProfileStringA / GetPrivateProfileIntA / WritePrivateProfileStringA (UpgradeApp): read and write
-   "key=value" lines under "[section]" in an INI file; names compare without case. */
+   "key=value" lines under "[section]" in an INI file; names compare without case. The file name is taken as
+   Mono's own file calls take it: with MONO_IOMAP set, a backslash separates folders as on Windows. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -27,12 +28,21 @@ static char *trim(char *s)
     return s;
 }
 
+static const char *file_name(const char *file, char *buf, size_t n)
+{
+    char *p;
+    if (!getenv("MONO_IOMAP")) return file;
+    snprintf(buf, n, "%s", file);
+    for (p = buf; *p; p++) if (*p == '\\') *p = '/';
+    return buf;
+}
+
 /* Finds the key's value in the section; copies it to out (size n) and returns 1, or returns 0. */
 static int find_value(const char *app, const char *key, const char *file, char *out, size_t n)
 {
-    char line[4096], *p, *eq;
+    char line[4096], name[4096], *p, *eq;
     int in = 0, found = 0;
-    FILE *f = fopen(file, "r");
+    FILE *f = fopen(file_name(file, name, sizeof name), "r");
     if (!f) return 0;
     while (!found && fgets(line, sizeof line, f)) {
         p = trim(line);
@@ -69,10 +79,10 @@ int GetPrivateProfileIntA(const char *app, const char *key, int def, const char 
 
 int WritePrivateProfileStringA(const char *app, const char *key, const char *value, const char *file)
 {
-    char line[4096], copy[4096], *p, *eq, *text = NULL;
+    char line[4096], copy[4096], name[4096], *p, *eq, *text = NULL;
     size_t len = 0;
     int in = 0, done = 0;
-    FILE *f = fopen(file, "r"), *o;
+    FILE *f = fopen(file = file_name(file, name, sizeof name), "r"), *o;
     FILE *m = open_memstream(&text, &len);
     if (!m) return 0;
     while (f && fgets(line, sizeof line, f)) {

@@ -6,7 +6,6 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub FirstStartShowsTheOfflineDiskAndTheNextStartBringsBackWindowAndLanguage()
-        File.Delete(SettingFile())
         WithMain(Sub(Main)
                      Assert.Equal("MP3 Loader 3.4.0", Main.Text)
                      Assert.Equal("?: [OffLine] ", Main.tvwRD.Nodes(0).Text)
@@ -21,7 +20,7 @@ Public Class MainWindowTests
                          Assert.Equal(New Size(700, 500), Main.Size)
                          Assert.Equal(200, Main.chdFile.Width)
                          Assert.Equal("Přenosný disk", Main.freRD.Text)
-                     End Sub)
+                     End Sub, KeepSettings:=True)
         Finally
             MP3loaderSpace.clsELVIVEXRegistry.DeleteValue(4, Uninstall, "DefaultLanguage")
         End Try
@@ -29,7 +28,9 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub AnOfflineDiskNamedOnTheCommandLineOpensAndTheInstallersMessageClosesIt()
-        Dim Disk As String = Path.Combine(Path.GetTempPath(), "argument.offd")
+        Dim Disk As String = Path.GetTempPath() & "argument\disk.offd"
+        Directory.CreateDirectory(Path.GetDirectoryName(Disk))
+        File.Delete(SettingFile())
         Dim Data As New NodeDataSet
         Data.Tables("tMain").Rows.Add(700 * 1024000L, 0, "Walkman", 7)
         For Each Row As Object() In {New Object() {Nothing, "?: [OffLine] ", 6, "?:"}, New Object() {Nothing, "Rock", 2, "?:\Rock"}, New Object() {Nothing, "<"}, New Object() {Nothing, "<"}}
@@ -91,7 +92,6 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub ClosingSavesTheSettingsAndTheOfflineDisk()
-        File.Delete(SettingFile("MP3LoaderDisk.xml"))
         WithMain(Sub(Main) Main.Width = 640)
         Dim Saved As New SettingDataSet
         Saved.ReadXml(SettingFile())

@@ -16,6 +16,8 @@ Module TestMain
                                       Console.WriteLine("FAIL " & info.TestDisplayName & ": " & info.ExceptionMessage & vbLf & info.ExceptionStackTrace)
                                   End Sub
             runner.OnExecutionComplete = Sub(info) Finished.Set()
+            ' Arguments, when given, pick the tests whose names hold one of them.
+            If Args.Length > 0 Then runner.TestCaseFilter = Function(Test) Args.Any(Function(Part) Test.DisplayName.Contains(Part))
             runner.Start(parallel:=False)
             Finished.WaitOne()
             Do While runner.Status <> AssemblyRunnerStatus.Idle

@@ -9,12 +9,15 @@ Imports MP3loaderSpace
 Friend Module Ui
     Private Host As Control
     Private ReadOnly Answers As New Queue(Of Object)
+    Private Failure As Exception
 
     ''' <summary>Runs Action on the forms' thread; what fails there fails the test.</summary>
     Sub OnUi(ByVal Action As Action)
         If Host Is Nothing Then
             Dim Ready As New Threading.ManualResetEvent(False)
             Dim Looper As New Threading.Thread(Sub()
+                                                   Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                                                   AddHandler Application.ThreadException, Sub(sender, e) Failure = e.Exception
                                                    Host = New Control
                                                    Dim Handle As IntPtr = Host.Handle
                                                    Dim Answerer As New Timer With {.Interval = 50}
@@ -28,16 +31,19 @@ Friend Module Ui
             Ready.WaitOne()
         End If
         Answers.Clear()
+        Failure = Nothing
         Try
             Host.Invoke(Action)
         Catch ex As TargetInvocationException
             Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
         End Try
+        ' What the form's own events threw while the test ran fails the test too.
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
     ''' <summary>
     ''' Answers the next dialogs in order: a DialogResult closes a message box, a String is typed
-    ''' into an input box, and an Action(Of Form) acts on the modal form that is open.
+    ''' into an input box, and a Sub(Form) acts on the modal form that is open.
     ''' </summary>
     Sub Answer(ParamArray Given() As Object)
         For Each Item As Object In Given
@@ -51,14 +57,14 @@ Friend Module Ui
             If Box.InvokeRequired OrElse Not Box.Modal OrElse Not Box.Visible Then Continue For
             Dim IsMessage As Boolean = Box.GetType().Name = "MessageBoxForm" OrElse Box.GetType() Is GetType(Form)
             If Answers.Count = 0 Then
-                ' An unexpected message box would hang the test, so it is turned down.
-                If IsMessage Then Box.DialogResult = DialogResult.Cancel
+                ' An unexpected message box or file dialog would hang the test, so it is turned down.
+                If IsMessage OrElse Box.GetType().Name = "DialogForm" Then Box.DialogResult = DialogResult.Cancel
                 Return
             End If
             Dim Given As Object = Answers.Peek()
-            If TypeOf Given Is Action(Of Form) Then
+            If TypeOf Given Is [Delegate] Then
                 Answers.Dequeue()
-                CType(Given, Action(Of Form))(Box)
+                CType(Given, [Delegate]).DynamicInvoke(Box)
             ElseIf IsMessage Then
                 Answers.Dequeue()
                 If TypeOf Given Is String Then
@@ -73,6 +79,16 @@ Friend Module Ui
             Return
         Next
     End Sub
+
+    ''' <summary>An answer for a file dialog: types the file name and accepts it.</summary>
+    Function ChooseFile(ByVal FileName As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   For Each Field As Control In Dialog.Controls
+                       If TypeOf Field Is ComboBox Then Field.Text = FileName
+                   Next
+                   Dialog.AcceptButton.PerformClick()
+               End Sub
+    End Function
 
     ''' <summary>Lets the form's timers and queued events run for the time given.</summary>
     Sub Pump(Optional ByVal Milliseconds As Integer = 100)
@@ -91,8 +107,15 @@ Friend Module Ui
         Return Main
     End Function
 
-    ''' <summary>Starts the main window, runs Test with it on the forms' thread, and closes it.</summary>
-    Sub WithMain(ByVal Test As Action(Of frmMain))
+    ''' <summary>
+    ''' Starts the main window, on the settings and offline disk of an earlier start or on none,
+    ''' runs Test with it on the forms' thread, and closes it.
+    ''' </summary>
+    Sub WithMain(ByVal Test As Action(Of frmMain), Optional ByVal KeepSettings As Boolean = False)
+        If Not KeepSettings Then
+            File.Delete(SettingFile())
+            File.Delete(SettingFile("MP3LoaderDisk.xml"))
+        End If
         OnUi(Sub()
                  Dim Main As frmMain = StartMain()
                  Try

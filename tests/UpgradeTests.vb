@@ -1,7 +1,7 @@
 Imports MP3loaderSpace
 
 ''' <summary>Job 11: the update check reads version.ini from its web address, here served by the stand-in
-''' stubs/updateserver.py reached through http_proxy, and offers the installer only for a newer version.</summary>
+''' stubs/updateserver.py reached as the proxy (as http_proxy does for the program), and offers the installer only for a newer version.</summary>
 Public Class UpgradeTests
     <Fact>
     Public Sub NewerWebVersionIsOfferedAndItsInstallerSavedOlderIsNot()
@@ -10,7 +10,7 @@ Public Class UpgradeTests
         Dim Server As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("python3", "../../../../stubs/updateserver.py " & Served) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(Me.GetType().Assembly.Location)})
         Try
-            Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & Server.StandardOutput.ReadLine())
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & Server.StandardOutput.ReadLine())
             Dim Offers As New List(Of String)
             Dim Up As UpgradeApp = Check(Served, 341, Offers)
             Assert.Contains("MP3 Loader Update", Offers)
@@ -26,28 +26,25 @@ Public Class UpgradeTests
         End Try
     End Sub
 
-    ''' <summary>Runs the check made at start-up and answers every message box with its default button.</summary>
+    ''' <summary>
+    ''' Runs the check made at start-up on the forms' thread and says Yes to the first message box,
+    ''' noting its title; any further one is turned down.
+    ''' </summary>
     Private Function Check(Served As String, WebVersion As Integer, Offers As List(Of String)) As UpgradeApp
         File.WriteAllText(Path.Combine(Served, "version.ini"), "[zjsappver]" & vbCrLf & "MP3 Loader=" & WebVersion & vbCrLf)
-        Dim Answer As New Timer With {.Interval = 100}
-        AddHandler Answer.Tick, Sub()
-                                    For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
-                                        Dim Box As Form = Application.OpenForms(i)
-                                        If Box.GetType().Name = "MessageBoxForm" AndAlso Box.Visible Then
-                                            Offers.Add(Box.Text)
-                                            Box.AcceptButton.PerformClick()
-                                        End If
-                                    Next
-                                End Sub
-        Dim Up As New UpgradeApp
-        Answer.Start()
-        Up.CheckNewVersion(True, True, False)
-        Dim Waited As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-        Do Until Up.CheckingEnded AndAlso (Up.DownloadEnded OrElse Not Up.ReturnValue) OrElse Waited.Elapsed.TotalSeconds > 30
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-        Answer.Dispose()
+        Dim Up As UpgradeApp = Nothing
+        OnUi(Sub()
+                 Answer(New Action(Of Form)(Sub(Box)
+                                                Offers.Add(Box.Text)
+                                                Box.DialogResult = DialogResult.Yes
+                                            End Sub))
+                 Up = New UpgradeApp
+                 Up.CheckNewVersion(True, True, False)
+                 Dim Waited As Stopwatch = Stopwatch.StartNew()
+                 Do Until Up.CheckingEnded AndAlso (Up.DownloadEnded OrElse Not Up.ReturnValue) OrElse Waited.Elapsed.TotalSeconds > 30
+                     Pump(10)
+                 Loop
+             End Sub)
         Return Up
     End Function
 End Class

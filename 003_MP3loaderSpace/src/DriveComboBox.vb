@@ -241,10 +241,10 @@ Partial Public Class DriveComboBox
         Me.bShowDrives = True
         Me.ComboBox1.Items.Clear()
         ReDim Drives(0)
-        LoadDrives()
         ' Items.Clear and ReDim wiped the offline entry. Assigning the property again puts it back
-        ' in slot 0 and at the end of the list.
+        ' in slot 0 and first in the list, where SelectDrive("0") looks for it.
         Me.UserDisk = Me.OffLine
+        LoadDrives()
         RaiseEvent Loaded(Me.ComboBox1.Items.Count)
         Me.bShowDrives = False
     End Sub

@@ -153,6 +153,13 @@ Partial Friend Class frmMain
     End Function
     Private Function getReadyBytesOfFiles(ByVal subNode As TreeNode, Optional ByVal TotalReady As Long = 0) As Long
         Dim Node As TreeNode, Tag As TagNode
+        ' The loop below counts the files of each child, so the root's own ready files are
+        ' counted here, at the first call.
+        If subNode.Parent Is Nothing Then
+            For Each oFiles As TagFiles In CType(subNode.Tag, TagNode).Files
+                If oFiles.Index = 2 Then TotalReady += oFiles.Size
+            Next
+        End If
         For Each Node In subNode.Nodes
             Tag = Node.Tag
             ' dosazení správného písmena

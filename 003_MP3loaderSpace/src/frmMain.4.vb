@@ -47,6 +47,7 @@ Partial Friend Class frmMain
                     MusicNode.Files(siF).Size = 0
                     canDeleted = False
                 Case 2
+                    MusicNode.Files(siF).Index = 0
                     MusicNode.Files(siF).Path = ""
                     currDrive.Ready -= MusicNode.Files(siF).Size
                     MusicNode.Files(siF).Size = 0
@@ -278,7 +279,7 @@ Partial Friend Class frmMain
         Dim TeggNode As TagNode = CType(e.Node.Tag, TagNode)
         ' Offsets of the folder name inside its path; e.g. "\Music\Rock" gives iIn 7 and iOut 11.
         ' Descendant paths share this prefix, so the same offsets rename them too.
-        iIn = InStr(TeggNode.Path, GetName(TeggNode.Path)) - 1
+        iIn = Len(TeggNode.Path) - Len(GetName(TeggNode.Path))
         iOut = iIn + Len(GetName(TeggNode.Path))
         fixFolderPath(e.Node, iIn, iOut, e.Label)
     End Sub

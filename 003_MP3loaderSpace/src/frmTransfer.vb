@@ -62,13 +62,14 @@ Friend Class frmTransfer
 
     ''' <summary>
     ''' Invoke waits for the UI thread, so the worker goes on only after the control has changed.
-    ''' SetDirText and SetFileText work the same way.
+    ''' SetDirText and SetFileText work the same way. Each calls Invoke on the control it asked
+    ''' InvokeRequired of: under Mono the form itself can still answer False while it opens.
     ''' </summary>
     Private Sub SetText(ByVal TextControl As Control, ByVal sText As String)
 
         If TextControl.InvokeRequired Then
             Dim d = New SetTextCallback(AddressOf SetText)
-            Me.Invoke(d, New Object() {TextControl, sText})
+            TextControl.Invoke(d, New Object() {TextControl, sText})
         Else
             TextControl.Text = sText
         End If
@@ -79,7 +80,7 @@ Friend Class frmTransfer
 
         If lblFrom.InvokeRequired Then
             Dim d = New SetDirTextCallback(AddressOf SetDirText)
-            Me.Invoke(d, New Object() {ioFile})
+            lblFrom.Invoke(d, New Object() {ioFile})
         Else
             lblFrom.Text = IIf(bLge, "Odkud: ", "From: ") & ioFile.DirectoryName
         End If
@@ -90,7 +91,7 @@ Friend Class frmTransfer
 
         If cpbPercent.InvokeRequired Then
             Dim d = New SetFileTextCallback(AddressOf SetFileText)
-            Me.Invoke(d, New Object() {ioFile})
+            cpbPercent.Invoke(d, New Object() {ioFile})
         Else
             ' Shows the name without its extension: "song.mp3" (8 characters) minus ".mp3" (4)
             ' leaves "song".
