@@ -6,6 +6,8 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub FirstStartShowsTheOfflineDiskAndTheNextStartBringsBackWindowAndLanguage()
+        Settings(Sub(Row) Return)
+        File.Delete(SettingFile())
         WithMain(Sub(Main)
                      Assert.Equal("MP3 Loader 3.4.0", Main.Text)
                      Assert.Equal("?: [OffLine] ", Main.tvwRD.Nodes(0).Text)
@@ -13,7 +15,7 @@ Public Class MainWindowTests
                      Assert.Equal("Removable disk", Main.freRD.Text)
                      Main.Size = New Size(700, 500)
                      Main.flvLocal.SetColumnWidth(0, 200)
-                 End Sub)
+                 End Sub, KeepSettings:=True)
         MP3loaderSpace.clsELVIVEXRegistry.CreateValue(4, Uninstall, "DefaultLanguage", "Czech")
         Try
             WithMain(Sub(Main)
@@ -30,6 +32,7 @@ Public Class MainWindowTests
     Public Sub AnOfflineDiskNamedOnTheCommandLineOpensAndTheInstallersMessageClosesIt()
         Dim Disk As String = Path.GetTempPath() & "argument\disk.offd"
         Directory.CreateDirectory(Path.GetDirectoryName(Disk))
+        Settings(Sub(Row) Return)
         File.Delete(SettingFile())
         Dim Data As New NodeDataSet
         Data.Tables("tMain").Rows.Add(700 * 1024000L, 0, "Walkman", 7)

@@ -23,12 +23,17 @@ Friend Module Trees
         Return FullName
     End Function
 
-    ''' <summary>Writes the settings for the next start (WithMain with KeepSettings), with no saved offline disk.</summary>
+    ''' <summary>
+    ''' Writes the settings for the next start (WithMain with KeepSettings), with no saved offline
+    ''' disk and no update check at start, whose worker thread would show its errors from outside
+    ''' the forms' thread.
+    ''' </summary>
     Sub Settings(ByVal Change As Action(Of SettingDataSet.tabSettingRow))
         Directory.CreateDirectory(Left(SettingFile(), InStrRev(SettingFile(), "\") - 1))
         File.Delete(SettingFile("MP3LoaderDisk.xml"))
         Dim Data As New SettingDataSet
         Dim Row As SettingDataSet.tabSettingRow = Data.tabSetting.NewtabSettingRow
+        Row.AutoUpdate = False
         Change(Row)
         Data.tabSetting.AddtabSettingRow(Row)
         Data.WriteXml(SettingFile())

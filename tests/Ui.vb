@@ -108,14 +108,11 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' Starts the main window, on the settings and offline disk of an earlier start or on none,
-    ''' runs Test with it on the forms' thread, and closes it.
+    ''' Starts the main window, on the settings and offline disk of an earlier start or on default
+    ''' settings, runs Test with it on the forms' thread, and closes it.
     ''' </summary>
     Sub WithMain(ByVal Test As Action(Of frmMain), Optional ByVal KeepSettings As Boolean = False)
-        If Not KeepSettings Then
-            File.Delete(SettingFile())
-            File.Delete(SettingFile("MP3LoaderDisk.xml"))
-        End If
+        If Not KeepSettings Then Settings(Sub(Row) Return)
         OnUi(Sub()
                  Dim Main As frmMain = StartMain()
                  Try
