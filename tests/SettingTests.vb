@@ -13,6 +13,9 @@ Public Class SettingTests
         WithMain(Sub(Main)
                      Answer(Sub(Dialog As Form)
                                 Dim Setting As frmSetting = Dialog
+                                ' Apply and Cancel must lie inside the dialog as it is shown, or no user can reach them.
+                                Assert.True(Setting.ClientRectangle.Contains(Setting.cmdSave.Bounds), "Apply is out of the dialog")
+                                Assert.True(Setting.ClientRectangle.Contains(Setting.cmdCancel.Bounds), "Cancel is out of the dialog")
                                 About = Setting.lblApp.Text
                                 Setting.chkStart.Checked = True
                                 Setting.chkUpdate.Checked = False

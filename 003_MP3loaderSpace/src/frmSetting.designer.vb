@@ -659,7 +659,7 @@ Partial Class frmSetting
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 16)
         Me.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.ClientSize = New System.Drawing.Size(541, 216)
+        Me.ClientSize = New System.Drawing.Size(541, 266)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdSave)
         Me.Controls.Add(Me.tabcon)
