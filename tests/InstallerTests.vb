@@ -43,6 +43,10 @@ Public Class InstallerTests
             Assert.True(myRegister.DeleteRegKey(2, Root, True))
             Assert.False(myRegister.DoesRegKeyExist(2, Root))
             Assert.False(myRegister.DeleteRegKey(2, Root, True))
+            ' A key that the registry refuses (its name is too long) is neither reported as written nor written to the hive's root.
+            Assert.False(myRegister.CreateValue(2, New String("k"c, 300), "InstallLocation", "C:
+orlalor\MP3Loader"))
+            Assert.Null(Microsoft.Win32.Registry.CurrentUser.GetValue("InstallLocation"))
         Finally
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(Root, False)
         End Try

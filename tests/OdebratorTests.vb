@@ -30,5 +30,8 @@ Public Class OdebratorTests
         Assert.True(OdebratorSpace.clsELVIVEXRegistry.DeleteKey(2, Key))
         Assert.False(OdebratorSpace.clsELVIVEXRegistry.DoesKeyExist(2, Key))
         Assert.False(OdebratorSpace.clsELVIVEXRegistry.DeleteKey(2, Key))
+        ' A key that the registry refuses (its name is too long) is neither reported as written nor written to the hive's root.
+        Assert.False(OdebratorSpace.clsELVIVEXRegistry.CreateValue(2, New String("k"c, 300), "Name", "Value"))
+        Assert.Null(Microsoft.Win32.Registry.CurrentUser.GetValue("Name"))
     End Sub
 End Class

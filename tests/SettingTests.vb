@@ -49,6 +49,9 @@ Public Class SettingTests
         Assert.EndsWith(" /systray", MP3loaderSpace.clsELVIVEXRegistry.QueryRegValue(2, RunKey, "MP3Loader", ""))
         MP3loaderSpace.clsELVIVEXRegistry.DeleteValue(2, RunKey, "MP3Loader")
         File.Delete(Player)
+        ' A key that the registry refuses (its name is too long) is neither reported as written nor written to the hive's root.
+        Assert.False(MP3loaderSpace.clsELVIVEXRegistry.CreateValue(2, New String("k"c, 300), "MP3Loader", "x"))
+        Assert.Null(Microsoft.Win32.Registry.CurrentUser.GetValue("MP3Loader"))
     End Sub
 
     <Fact>

@@ -39,6 +39,7 @@ Module clsELVIVEXRegistry
         Try
             RegKey = RegKey.OpenSubKey(strKey, False)
         Catch
+            RegKey = Nothing
         End Try
 
         If RegKey Is Nothing Then
@@ -66,6 +67,7 @@ Module clsELVIVEXRegistry
         Try
             RegKey = RegKey.CreateSubKey(strKey)
         Catch
+            RegKey = Nothing
         End Try
 
         If RegKey Is Nothing Then
@@ -94,6 +96,7 @@ Module clsELVIVEXRegistry
         Try
             RegKey = RegKey.OpenSubKey(strKey, True)
         Catch
+            RegKey = Nothing
             CreateValue = False
         End Try
 
@@ -124,7 +127,12 @@ Module clsELVIVEXRegistry
 
         ' DeleteSubKey refuses a key that has children, so keys with subkeys go through
         ' DeleteSubKeyTree.
-        If RegKey.OpenSubKey(strKey).SubKeyCount > 0 Then
+        Dim intCount As Integer
+        With RegKey.OpenSubKey(strKey)
+            intCount = .SubKeyCount
+            .Close()
+        End With
+        If intCount > 0 Then
             RegKey.DeleteSubKeyTree(strKey)
         Else
             RegKey.DeleteSubKey(strKey)
@@ -147,7 +155,7 @@ Module clsELVIVEXRegistry
         Try
             RegKey = RegKey.OpenSubKey(strKey, True)
             If Not RegKey Is Nothing Then
-                RegKey.DeleteValue(strValName)
+                RegKey.DeleteValue(strValName, False)
                 RegKey.Flush()
                 RegKey.Close()
                 RegKey = Nothing

@@ -28,6 +28,7 @@ Public Class myRegister
             ' Opened read-only, so the existence check needs no write permission.
             rkRegKey = rkRegKey.OpenSubKey(strKey, False)
         Catch
+            rkRegKey = Nothing
         End Try
 
         If (rkRegKey Is Nothing) Then
@@ -54,6 +55,7 @@ Public Class myRegister
             ' existing key as well as a new one.
             rkRegKey = rkRegKey.CreateSubKey(strKey)
         Catch
+            rkRegKey = Nothing
         End Try
 
         If (rkRegKey Is Nothing) Then
@@ -89,6 +91,7 @@ Public Class myRegister
         Try
             rkRegKey = rkRegKey.OpenSubKey(strKey, True)
         Catch
+            rkRegKey = Nothing
             CreateValue = False
         End Try
 
@@ -114,7 +117,12 @@ Public Class myRegister
             rkRegKey = GetRegKey(lngrootkey)
 
             'check to see if subkeys exist
-            If (rkRegKey.OpenSubKey(strKey).SubKeyCount > 0) Then
+            Dim intCount As Integer
+            With rkRegKey.OpenSubKey(strKey)
+                intCount = .SubKeyCount
+                .Close()
+            End With
+            If (intCount > 0) Then
                 rkRegKey.DeleteSubKeyTree(strKey)
             Else
                 rkRegKey.DeleteSubKey(strKey)
@@ -150,7 +158,7 @@ Public Class myRegister
             rkRegKey = rkRegKey.OpenSubKey(strKey, True)
 
             If Not rkRegKey Is Nothing Then
-                rkRegKey.DeleteValue(strValName)
+                rkRegKey.DeleteValue(strValName, False)
                 rkRegKey.Flush()
                 rkRegKey.Close()
                 rkRegKey = Nothing
@@ -218,6 +226,7 @@ Public Class myRegister
 
             'if we got to here then all worked, return the value
             QueryRegNames = rkRegKey.GetValueNames
+            rkRegKey.Close()
         Catch
             QueryRegNames = strReturn
         End Try
@@ -240,6 +249,7 @@ Public Class myRegister
             End If
 
             QueryRegKeys = rkRegKey.GetSubKeyNames
+            rkRegKey.Close()
         Catch
             QueryRegKeys = strReturn
         End Try
@@ -270,7 +280,7 @@ Public Class myRegister
                 strValue = ""
                 ' Both sides are lower-cased, so strVal "music" matches data "C:\MUSIC\App". An
                 ' empty strVal matches the first value listed.
-                If LCase$(CStr(rkRegKey.GetValue(strValue_IT, strValue))).Contains(LCase$(strVal)) Then
+                If LCase$(TryCast(rkRegKey.GetValue(strValue_IT, strValue), String) & "").Contains(LCase$(strVal)) Then
                     FindRegValue = strValue_IT
                     Exit For
                 End If

@@ -39,6 +39,7 @@ Public Function DoesRegKeyExist(ByVal lngRootKey As Integer, ByVal strKey As Str
     Try
         regkey = regkey.OpenSubKey(strKey, False)
     Catch
+        regkey = Nothing
     End Try
 
     If (regkey Is Nothing) Then
@@ -71,6 +72,7 @@ Public Function CreateRegKey(ByVal lngrootkey As Integer, ByVal strKey As String
     Try
         regkey = regkey.CreateSubKey(strKey)
     Catch
+        regkey = Nothing
     End Try
 
     If (regkey Is Nothing) Then
@@ -111,6 +113,7 @@ Public Function CreateValue(ByVal lngrootkey As Integer, ByVal strKey As String,
     Try
         regkey = regkey.OpenSubKey(strKey, True)
     Catch
+        regkey = Nothing
         CreateValue = False
     End Try
 
@@ -144,7 +147,12 @@ Public Function DeleteRegKey(ByVal lngrootkey As Integer, ByVal strKey As String
 
     ' DeleteSubKey throws when the key still has subkeys, so keys with children go through
     ' DeleteSubKeyTree instead.
-    If regkey.OpenSubKey(strKey).SubKeyCount > 0 Then
+    Dim intCount As Integer
+    With regkey.OpenSubKey(strKey)
+        intCount = .SubKeyCount
+        .Close()
+    End With
+    If intCount > 0 Then
 
         regkey.DeleteSubKeyTree(strKey)
 
@@ -179,7 +187,7 @@ Public Function DeleteValue(ByVal lngrootkey As Integer, ByVal strKey As String,
     Try
         regkey = regkey.OpenSubKey(strKey, True)
         If (regkey IsNot Nothing) Then
-            regkey.DeleteValue(strValName)
+            regkey.DeleteValue(strValName, False)
             regkey.Flush()
             regkey.Close()
             regkey = Nothing
@@ -238,7 +246,9 @@ Public Function QueryRegNames(ByVal lngrootkey As Integer, ByVal strKey As Strin
         If (regkey Is Nothing) Then
             Return regVals
         End If
-        Return regkey.GetValueNames
+        regVals = regkey.GetValueNames
+        regkey.Close()
+        Return regVals
     Catch
         Return regVals
     End Try
@@ -262,7 +272,9 @@ Public Function QueryRegKeys(ByVal lngrootkey As Integer, ByVal strKey As String
 
         End If
 
-        Return regkey.GetSubKeyNames
+        regVals = regkey.GetSubKeyNames
+        regkey.Close()
+        Return regVals
 
     Catch
 
@@ -300,7 +312,7 @@ Public Function FindRegValue(ByVal lngrootkey As Integer, ByVal strKey As String
 
             strValue = ""
 
-            If LCase(CType(regkey.GetValue(strEntry, strValue), String)).Contains(LCase(strVal)) Then
+            If LCase(TryCast(regkey.GetValue(strEntry, strValue), String) & "").Contains(LCase(strVal)) Then
 
                 FindRegValue = strEntry
                 Exit For
