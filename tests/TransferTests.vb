@@ -32,6 +32,10 @@ Public Class TransferTests
                      Assert.Equal(New FileInfo(Root & "\New\new.mp3").FullName, TagOf(Added).Files(1).Path)
                      Assert.Equal("0 kB", Main.lblReady.Text)
                  End Sub)
+        ' The transfer's bar paints a small value against a large maximum (a fill narrower than one pixel).
+        Using Bar As New CoolProgressBar With {.Width = 100, .Maximum = 1000, .Value = 1}, Image As New Bitmap(100, 23)
+            Bar.DrawToBitmap(Image, Bar.ClientRectangle)
+        End Using
     End Sub
 
     <Fact>

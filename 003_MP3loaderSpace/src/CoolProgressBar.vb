@@ -205,7 +205,7 @@ Public Class CoolProgressBar
 
     Private Function ComputeAreaFill() As Rectangle
         If Value > 0 Then
-            Return (New Rectangle(0, 0, CInt(Me.Width * Value / Maximum), Me.Height))
+            Return (New Rectangle(0, 0, Math.Max(1, CInt(Me.Width * Value / Maximum)), Me.Height))
         Else
             Return (New Rectangle(0, 0, 1, Me.Height))
         End If
@@ -219,14 +219,16 @@ Public Class CoolProgressBar
         Dim fillrect As Rectangle = ComputeAreaFill()
         Dim myGradientBrush1 As SolidBrush = New System.Drawing.SolidBrush(Gradient_Fill_1)
         Dim filllinearGradientBrush As LinearGradientBrush = New Drawing2D.LinearGradientBrush(fillrect, m_fill1, m_fill2, Fill)
-        Dim backfilllinearGradientBrush As LinearGradientBrush = New Drawing2D.LinearGradientBrush(fillrect, m_backfill1, m_backfill2, BackFill)
+        Dim backfilllinearGradientBrush As LinearGradientBrush = New Drawing2D.LinearGradientBrush(ComputeTotalArea(0), m_backfill1, m_backfill2, BackFill)
         e.FillRectangle(backfilllinearGradientBrush, 0, 0, Width, Height)
         If Value > 0 Then
             e.FillRectangle(filllinearGradientBrush, fillrect)
         End If
 
         If m_showborder Then
-            e.DrawRectangle(New Pen(m_border, m_borderwidth), ComputeTotalArea(1))
+            Using BorderPen As New Pen(m_border, m_borderwidth)
+                e.DrawRectangle(BorderPen, ComputeTotalArea(1))
+            End Using
         End If
         myGradientBrush1.Dispose()
         filllinearGradientBrush.Dispose()
@@ -263,7 +265,7 @@ Public Class CoolProgressBar
     Private Sub DrawText(ByVal e As System.Drawing.Graphics)
         Dim s As String = ""
         If m_bText <> "" Then s = m_bText
-        If m_aText <> "" Then s = m_aText
+        If m_aText <> "" Then s = If(s = "", m_aText, s & " " & m_aText)
         If s <> "" Then DrawText(e, s)
     End Sub
 
@@ -277,10 +279,12 @@ Public Class CoolProgressBar
             Case Else
                 ii = 0
         End Select
-        e.DrawString(sText, Font, _
-          New SolidBrush(m_ShadowColor), (Width - fs.Width) / 2, ((Height - fs.Height) / 2) - ii)
-        e.DrawString(sText, Font, _
-            New SolidBrush(m_TextColor), ((Width - fs.Width) / 2) - 1, ((Height - fs.Height) / 2) - ii - 1)
+        Using ShadowBrush As New SolidBrush(m_ShadowColor), TextBrush As New SolidBrush(m_TextColor)
+            e.DrawString(sText, Font, _
+              ShadowBrush, (Width - fs.Width) / 2, ((Height - fs.Height) / 2) - ii)
+            e.DrawString(sText, Font, _
+                TextBrush, ((Width - fs.Width) / 2) - 1, ((Height - fs.Height) / 2) - ii - 1)
+        End Using
     End Sub
 
 
