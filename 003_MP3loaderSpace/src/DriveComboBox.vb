@@ -58,12 +58,13 @@ Partial Public Class DriveComboBox
         End Get
         Set(ByVal value As String)
             ' The item removed is the previous offline name, because OffLine is only updated
-            ' below.
+            ' below. A new name replaces it as the first item, where SelectDrive("0") looks for it.
             If value = "" Then
                 ComboBox1.Items.Remove(OffLine)
                 Drives(0).Letter = ""
             Else
-                ComboBox1.Items.Add(value)
+                ComboBox1.Items.Remove(OffLine)
+                ComboBox1.Items.Insert(0, value)
                 Drives(0).Letter = "0"
                 Drives(0).Name = value
                 Drives(0).Type = 7
@@ -175,8 +176,8 @@ Partial Public Class DriveComboBox
             Dim Drive As New SysDrives
             For Each Drive In Drives
                 ' The icon is chosen by the first character of the item text, which for drive
-                ' items is the drive letter.
-                If Microsoft.VisualBasic.Left(sText, 1) = Drive.Letter Then
+                ' items is the drive letter; the offline item takes slot 0's.
+                If Microsoft.VisualBasic.Left(sText, 1) = Drive.Letter Or (sText = OffLine And Drive.Letter = "0") Then
                     imgDisk.Draw(e.Graphics, New Point(5, e.Bounds.Top), Drive.Type)
                     Exit For
                 End If
