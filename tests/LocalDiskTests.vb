@@ -16,13 +16,14 @@ Public Class LocalDiskTests
         MakeFile(Music & "\Rock\d.jpg")
         MakeFile(Music & "\Rock\Live\x.mp3")
         MakeFile(Music & "\Docs\readme.txt")
+        MakeFile(Music & "\Zed\Old\y.mp3")
         WithMain(Sub(Main)
                      Assert.Contains("/", Main.dcbLocal.Drives.Select(Function(Drive) Drive.Letter))
                      ' MusicFilters checks its patterns on C:\, which is missing here, so they are put in place.
                      SetField(Main.ftvLocal, "sFilters", "*.mp3;*.wma;*.ogg")
                      Main.ftvLocal.Disk = Music & "\"
                      Dim Tree As TreeView = LocalTree(Main), List As ListView = LocalList(Main)
-                     Assert.Equal("Docs,Rock", Texts(Tree.Nodes))
+                     Assert.Equal("Docs,Rock,Zed", Texts(Tree.Nodes))
                      Assert.NotEqual(2, Tree.Nodes(0).ImageIndex)
                      Assert.Equal(2, Tree.Nodes(1).ImageIndex)
                      Tree.Nodes(1).Expand()
@@ -48,6 +49,10 @@ Public Class LocalDiskTests
                      Assert.Null(List.ListViewItemSorter)
                      Run(List, "OnColumnClick", New ColumnClickEventArgs(1))
                      Assert.Equal("b.mp3,e.mp3,a.mp3", Texts(List.Items))
+                     ' A folder deleted outside the program expands to nothing instead of throwing.
+                     Directory.Delete(Music & "\Zed", True)
+                     Tree.Nodes(2).Expand()
+                     Assert.Equal(0, Tree.Nodes(2).Nodes.Count)
                  End Sub, KeepSettings:=True)
     End Sub
 
@@ -76,6 +81,11 @@ Public Class LocalDiskTests
                      Run(LocalList(Main), "OnKeyDown", New KeyEventArgs(Keys.Delete))
                      Assert.False(File.Exists(Song))
                      Assert.Equal("b.mp3", Texts(LocalList(Main).Items))
+                     ' A new folder in one never expanded comes beside its real subfolders.
+                     ShowLocal(Main, Music, "Old")
+                     Answer("Mix")
+                     Main.miLDNewFolder.PerformClick()
+                     Assert.Equal("Mix,Sub", Texts(LocalTree(Main).Nodes(0).Nodes))
                      ShowLocal(Main, Music, "Old")
                      Answer(DialogResult.No)
                      Main.miLDDelFolder.PerformClick()

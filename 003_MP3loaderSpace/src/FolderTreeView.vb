@@ -225,6 +225,7 @@ Public Class FolderTreeView
         If diDir.Exists = False Then
             ShowError(57, diDir.FullName)
             RaiseEvent DiskChanged("C")
+            Exit Sub
         End If
 
 
@@ -390,6 +391,7 @@ Public Class FolderTreeView
         oFound = False
 
         For I = 2 To UBound(DT)
+            oFound = False
             For Each aNode In oNode.Nodes
                 If aNode.Text = DT(I) Then
                     oNode = aNode
@@ -428,6 +430,9 @@ Public Class FolderTreeView
             End Try
             TreeView1.Nodes.Add(Parent)
         Else
+            ' A folder never expanded holds only its placeholder, so its real subfolders are
+            ' loaded first.
+            TreeView1.SelectedNode.Expand()
             For Each child As TreeNode In TreeView1.SelectedNode.Nodes
                 If LCase(child.Text) = LCase(Name) Then
                     Return False
