@@ -65,6 +65,8 @@ Public Class LocalDiskTests
         Dim Titles As New List(Of String)
         WithMain(Sub(Main)
                      ShowLocal(Main, Music, "Rock")
+                     ' The name offered comes from the removable disk's tree, which may have no folder selected.
+                     Main.tvwRD.SelectedNode = Nothing
                      Answer("New:Folder")
                      Main.miLDNewFolder.PerformClick()
                      Assert.True(Directory.Exists(Music & "\Rock\NewFolder"))

@@ -144,7 +144,7 @@ Partial Friend Class frmMain
     Private Sub CreateLFolder()
         Dim StrTit As String = IIf(bLge, "Nová složka", "New folder")
 
-        strin = InputBox(IIf(bLge, "Vložte jméno nové složky", "Enter name of new folder"), StrTit, tvwRD.SelectedNode.Text)
+        strin = InputBox(IIf(bLge, "Vložte jméno nové složky", "Enter name of new folder"), StrTit, If(tvwRD.SelectedNode Is Nothing, "", tvwRD.SelectedNode.Text))
         If strin = "" Then Exit Sub
 
         If Not ftvLocal.FolderCreate(fixName(strin, False)) Then
