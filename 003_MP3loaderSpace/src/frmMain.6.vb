@@ -291,7 +291,7 @@ XX:     Return Creturn
     Private Sub miRDPlayFolder_Click(sender As System.Object, e As System.EventArgs) Handles miRDPlayFolder.Click
         Dim tNode As TagNode
 
-        If tvwRD.Nodes.Count = 0 Then Exit Sub
+        If tvwRD.Nodes.Count = 0 Or tvwRD.SelectedNode Is Nothing Then Exit Sub
         tNode = CType(tvwRD.SelectedNode.Tag, TagNode)
         workWinamp(tNode.Path)
 
@@ -357,9 +357,9 @@ XX:     Return Creturn
             ' Drive roots are accepted before the attribute test, since roots normally carry
             ' hidden and system flags.
             If di.Root.ToString = di.FullName Then Return True
-            ' Attributes are compared for equality, so only these exact combinations are rejected.
-            ' A hidden folder that also has the Archive flag passes.
-            If di.Attributes = (FileAttributes.Hidden Or FileAttributes.Directory) _
+            ' The first combination is tested as flags, so a hidden folder that also has the Archive
+            ' or another flag is rejected too.
+            If (di.Attributes And (FileAttributes.Hidden Or FileAttributes.Directory)) = (FileAttributes.Hidden Or FileAttributes.Directory) _
                 Or di.Attributes = (FileAttributes.ReadOnly Or FileAttributes.Hidden Or FileAttributes.Directory) _
                 Or di.Attributes = (FileAttributes.Hidden Or FileAttributes.System Or FileAttributes.Directory) Then
                 Return False
@@ -388,9 +388,10 @@ XX:     Return Creturn
             ' With Info False the error is swallowed silently.
             If Info = True Then MsgBox(ex.Message, MsgBoxStyle.Exclamation, ex.Source)
         Finally
-            ' The result is True even when the delete fails or the file is missing. Only an empty
-            ' path returns False.
-            KillFile = True
+            ' The result is True when the file is gone, deleted or missing before; a failed delete
+            ' or an empty path returns False.
+            f.Refresh()
+            KillFile = Not f.Exists
         End Try
     End Function
 
@@ -405,7 +406,7 @@ XX:     Return Creturn
             c = Mid(fName, i, 1)
             OK = True
             ' For example, "a:b?" becomes "ab" and Illegal collects ": ? ".
-            If c = "*" Or c = "/" Or c = "!" Or c = "?" Or c = """" Or c = ">" Or c = "<" Or c = ":" Or c = "\" Then
+            If c = "*" Or c = "/" Or c = "!" Or c = "|" Or c = "?" Or c = """" Or c = ">" Or c = "<" Or c = ":" Or c = "\" Then
                 OK = False    'nonCharacters
             End If
 
