@@ -36,11 +36,11 @@ Public Class LocalDiskTests
                      Main.miLDSelAll.PerformClick()
                      Assert.Equal(3, List.SelectedItems.Count)
                      Pick(List, "a.mp3")
-                     Assert.Equal("1 file takes" & Format(0.3, "###0.0 MB"), Main.flvLocal.chdFile.Text)
+                     Assert.Equal("1 file takes " & Format(0.3, "###0.0 MB"), Main.flvLocal.chdFile.Text)
                      ' Select all counts the total even when the last file already was selected.
                      Pick(List, "e.mp3")
                      Main.miLDSelAll.PerformClick()
-                     Assert.Equal("3 files take" & Format(0.6, "###0.0 MB"), Main.flvLocal.chdFile.Text)
+                     Assert.Equal("3 files take " & Format(0.6, "###0.0 MB"), Main.flvLocal.chdFile.Text)
                      ' Mono sorts each item as it is added, before its size is set, so the size
                      ' order is tried last, on a loaded list.
                      Run(List, "OnColumnClick", New ColumnClickEventArgs(1))

@@ -255,13 +255,13 @@ Public Class FileListView
     End Function
 
     Private Sub ShowFileSize(ByVal Pocet As Integer, ByVal Velikost As Long)
-        Dim sPocet As String = " files take"
+        Dim sPocet As String = " files take "
         If CzechLanguage Then
             ' Czech uses one form for 1, another for 2 to 4, and a third for 0 and for 5 or more.
             sPocet = IIf(Pocet = 1, " soubor má ", " soubory mají ")
             If Pocet > 4 Or Pocet = 0 Then sPocet = " souborů má "
         Else
-            If Pocet = 1 Then sPocet = " file takes"
+            If Pocet = 1 Then sPocet = " file takes "
         End If
         ' Bytes are divided by 1,000,000, so 2500000 bytes shows as "2.5 MB".
         chdFile.Text = Pocet & sPocet & Format(Velikost / 1000000, "###0.0 MB")

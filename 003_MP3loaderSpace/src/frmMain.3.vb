@@ -565,14 +565,14 @@ Partial Friend Class frmMain
         ShowFileSize(lvwRD.Items.Count, Me.SizeOfDir)
     End Sub
     Private Sub ShowFileSize(ByVal Pocet As Integer, ByVal Velikost As Long)
-        Dim HKSF As String = " files take"
+        Dim HKSF As String = " files take "
         If bLge Then
             ' Czech plural forms: 1 takes "soubor", 2 to 4 take "soubory", and 0 or more than 4
             ' take "souborů".
             HKSF = IIf(Pocet = 1, " soubor má ", " soubory mají ")
             If Pocet > 4 Or Pocet = 0 Then HKSF = " souborů má "
         Else
-            If Pocet = 1 Then HKSF = " file takes"
+            If Pocet = 1 Then HKSF = " file takes "
         End If
         chdFile.Text = CStr(Pocet) + HKSF + Format(Velikost / 1000000, "###0.0 MB")
     End Sub
