@@ -160,6 +160,7 @@ Friend Class frmSetting
             .ReportList = ByteToString(bytes)
             .ShowDialog(Me) 'zobrazi se obara uprostred aplikacniho okna
         End With
+        frmRep.Dispose()
     End Sub
 
     ''' <summary>

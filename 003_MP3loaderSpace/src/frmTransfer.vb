@@ -140,10 +140,11 @@ Friend Class frmTransfer
     End Sub
 
     ''' <summary>
-    ''' This runs after success, abort or cancel alike, so the form always closes when the worker
-    ''' ends.
+    ''' This runs after success, abort, cancel or an error alike, so the form always closes when
+    ''' the worker ends; an error is shown first.
     ''' </summary>
     Private Sub bgw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw.RunWorkerCompleted
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Exclamation, Me.Text)
         Zavrit = True
         Me.Close()
     End Sub
@@ -168,11 +169,12 @@ Friend Class frmTransfer
                 old.CopyTo(iof.FullName)
             Catch ex As Exception
                 Select Case Except(Err.Number, ex, iof.FullName, sCopyFile)
-                    ' Stepping i back makes Next repeat the same file. Result 2 leaves without
-                    ' setting Zavrit, and the completed handler still closes the form. Result 3
-                    ' counts the file as done.
+                    ' Stepping i back makes Next repeat the same file, before anything is counted.
+                    ' Result 2 leaves without setting Zavrit, and the completed handler still
+                    ' closes the form. Result 3 counts the file as done.
                     Case 1
                         i -= 1
+                        Continue For
                     Case 2
                         Exit Sub
                 End Select
@@ -200,7 +202,7 @@ Friend Class frmTransfer
     Private Function CopyNodes(ByVal subNode As TreeNode, Optional ByVal TotalReady As Long = 0) As Long
         Dim thisTag As frmMain.TagNode = CType(subNode.Tag, frmMain.TagNode)
         ' A folder tagged 2 or 3 is skipped together with its whole subtree.
-        If thisTag.Index = 2 Or thisTag.Index = 3 Then Return 0
+        If thisTag.Index = 2 Or thisTag.Index = 3 Then Return TotalReady
         Dim Dest As New IO.DirectoryInfo(joinDirs(thisTag.Path))
         If Not Dest.Exists Then
             Try
@@ -388,7 +390,7 @@ Friend Class frmTransfer
             ' Trans.Color1.
             If thisTag.Index = 2 Then
                 thisTag.Index = 1
-                subNode.ForeColor = Trans.Color1
+                tvwTrans.Invoke(New MethodInvoker(Sub() subNode.ForeColor = Trans.Color1))
                 subNode.Tag = thisTag
             End If
             TotalReady = UploadFiles(subNode, TotalReady)
