@@ -6,6 +6,7 @@ Public Class FileIcons
    ByVal cbFileInfo As Integer, _
    ByVal uFlags As Integer) _
    As IntPtr
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     Private Const SHGFI_ICON As Int32 = 256
     Private Const SHGFI_SMALLICON As Int32 = 1
     ''' <summary>
@@ -138,6 +139,8 @@ Public Class FileIcons
                 If strExt = ".exe" Or strExt = ".ico" Or strExt = ".lnk" Then
                     intIndex = FileTypeImageIndex(lvw.Tag.ToString & itm.Text, "file")
                     itm.ImageIndex = intIndex
+                    ' The program's own icon is not reused for the next file of another type.
+                    strSearchExt = ""
                 Else
                     ' Two neighbouring items with the same extension reuse the last index instead
                     ' of searching again.
@@ -180,7 +183,11 @@ Public Class FileIcons
         ElseIf iSize = IconSize.Large Then
             Handle = SHGetFileInfo(Filename, 0, info, System.Runtime.InteropServices.Marshal.SizeOf(info), SHGFI_ICON)
         End If
-        ' The icon comes from the handle placed in info, not from the function's return value.
-        Return System.Drawing.Icon.FromHandle(info.hIcon)
+        ' The icon comes from the handle placed in info, not from the function's return value. A
+        ' copy is returned and the shell's handle destroyed; without a handle the generic
+        ' application icon stands in, so the image lists keep one icon per file type.
+        If info.hIcon = IntPtr.Zero Then Return System.Drawing.SystemIcons.Application
+        GetIcon = CType(System.Drawing.Icon.FromHandle(info.hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(info.hIcon)
     End Function
 End Class

@@ -179,7 +179,7 @@ Public Class UpgradeApp
                 End If
                 fs.Write(oRead, 0, iRead)
                 ' percentage
-                If CInt(iOffset / lngFLength * 100) <> StazenoProcent Then StazenoProcent = CInt(iOffset / lngFLength * 100)
+                If lngFLength > 0 AndAlso CInt(iOffset / lngFLength * 100) <> StazenoProcent Then StazenoProcent = CInt(iOffset / lngFLength * 100)
             End While
             fs.Close()
             objResp.Close()
