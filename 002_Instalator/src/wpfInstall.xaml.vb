@@ -99,6 +99,7 @@ Partial Public Class wpfInstall
         'kontrola existence zip v balíčku instalace
         Dim sConvManifest As String() = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceNames()
         Dim bSouborExistuje As Boolean
+        Dim bZipChybi As Boolean
         For Each sF As myAppFiles In sFiles
             If sF.OnlyRemove = False Then
                 bSouborExistuje = False
@@ -118,6 +119,7 @@ Partial Public Class wpfInstall
                     ' The loop continues, so every missing file shows its own dialog before the
                     ' tabs are disabled.
                     DisableTab()
+                    bZipChybi = True
                 End If
             End If
             If sF.Register = True Then
@@ -187,8 +189,9 @@ Partial Public Class wpfInstall
         lblFramework.ToolTip = "http://www.microsoft.com/cs-cz/download/details.aspx?id=17851"
         ' LoadWelcome is called directly because the first selection of tbpWelcome came while
         ' ZJShareMem was still Nothing. It needs the FWInstalled and SQLInstalled values set by
-        ' CheckLibraries.
+        ' CheckLibraries. It enables Next, so a missing zip disables the tabs again.
         LoadWelcome()
+        If bZipChybi Then DisableTab()
     End Sub
 
     Private Sub CheckLibraries()
@@ -306,6 +309,8 @@ Partial Public Class wpfInstall
         ' ZJShareMem is Nothing until Loaded runs, so selection changes raised while the window is
         ' built do not run the page loaders.
         If ZJShareMem Is Nothing Then Exit Sub
+        ' A list box on a page raises its own SelectionChanged, which bubbles up to here.
+        If e.OriginalSource IsNot tabMain Then Exit Sub
         If vb.IsNothing(tabMain.SelectedItem) Then Exit Sub
 
         Select Case CType(tabMain.SelectedItem, TabItem).Name
@@ -537,6 +542,13 @@ Partial Public Class wpfInstall
 
         'rozbití sdílené paměti
         ZJShareMem.ResetMemory()
+
+        ' A failed install neither starts the program nor reports completion.
+        If e.Error IsNot Nothing Then
+            ShowInfo("--- INSTALACE SELHALA --- " & e.Error.Message)
+            btnNext.IsEnabled = True
+            Exit Sub
+        End If
 
         ' This handler runs on the UI thread, so the checkbox can be read directly.
         If ckbRun.IsChecked Then

@@ -142,6 +142,8 @@ Public Class wpfUninstall
         ' IsSelected, before Loaded has created ZJShareMem; returning here keeps the tab handlers
         ' from running that early.
         If ZJShareMem Is Nothing Then Return
+        ' A list box on a page raises its own SelectionChanged, which bubbles up to here.
+        If e.OriginalSource IsNot tabMain Then Return
         If IsNothing(tabMain.SelectedItem) Then Return
 
         ' Selecting a tab does that page's work. Reaching tbpUninstall starts the removal straight
@@ -224,9 +226,9 @@ Public Class wpfUninstall
         lbxDatabaze.Items.Clear()
         lbxDatabaze.Items.Clear()
 
-        ' This default is written again every time the Options tab is shown. Going Back and then
-        ' Next replaces a folder chosen with btnFolder.
-        txtFolder.Text = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Zaloha " & App.SafeName
+        ' The default is written the first time the Options tab is shown, so a folder chosen with
+        ' btnFolder stays when going Back and then Next.
+        If txtFolder.Text = "" Then txtFolder.Text = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Zaloha " & App.SafeName
 
         Dim pripona As String = ""
         For c = 0 To UBound(sFiles)
