@@ -325,13 +325,12 @@ Public Class FileListView
     Public Sub SelectAllFiles()
         ' If every item is already selected, this deselects them all.
         Dim varSelect As Boolean = IIf(ListView1.SelectedItems.Count = ListView1.Items.Count, False, True)
-        ' Each Selected change raises ItemSelectionChanged. Counting is turned back on only before
-        ' the last item; after the loop it is on again and the total is worked out once more, which
-        ' also covers an empty list and a last item that kept its state.
+        ' Each Selected change raises ItemSelectionChanged. Counting stays off during the loop and
+        ' the total is worked out once after it, also for an empty list or a last item that kept
+        ' its state.
         CountSelection = False
         Dim Items As ListViewItem
         For Each Items In ListView1.Items
-            If Items.Index = ListView1.Items.Count - 1 Then CountSelection = True
             Items.Selected = varSelect
         Next
         CountSelection = True

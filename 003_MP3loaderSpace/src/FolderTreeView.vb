@@ -388,7 +388,6 @@ Public Class FolderTreeView
         Next aNode
 
         If oFound = False Then Exit Sub
-        oFound = False
 
         For I = 2 To UBound(DT)
             oFound = False
