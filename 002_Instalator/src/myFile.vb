@@ -19,7 +19,7 @@ Public Class myFile
 
     ''' <summary>
     ''' True when the file is gone afterwards, also when it was never there; False for an empty path
-    ''' or a file that cannot be deleted. No caller tells what the two flags do, so they are unused.
+    ''' or a file that cannot be deleted. Option1 and Option2 are ignored.
     ''' </summary>
     Public Shared Function Delete(ByVal FullName As String, ByVal Option1 As Boolean, ByVal Option2 As Boolean) As Boolean
         If FullName = "" Then Return False

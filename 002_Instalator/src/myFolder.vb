@@ -12,7 +12,7 @@ Public Class myFolder
         Return IO.Path.GetDirectoryName(FullName)
     End Function
 
-    ''' <summary>No caller tells what the two flags do, so they are unused.</summary>
+    ''' <summary>Option1 and Option2 are ignored.</summary>
     Public Shared Function Exist(ByVal Folder As String, ByVal Option1 As Boolean, ByVal Option2 As Boolean) As Boolean
         Return IO.Directory.Exists(Folder)
     End Function
@@ -22,7 +22,7 @@ Public Class myFolder
     End Sub
 
     ''' <summary>
-    ''' Without Recursive only an empty folder goes. True when the folder was deleted. No caller tells what Option1 does.
+    ''' Without Recursive only an empty folder goes. True when the folder was deleted. Option1 is ignored.
     ''' </summary>
     Public Shared Function Delete(ByVal Folder As String, ByVal Option1 As Boolean, ByVal Recursive As Boolean) As Boolean
         Try

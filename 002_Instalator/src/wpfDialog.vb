@@ -3,8 +3,7 @@ Imports System.Windows.Controls
 
 ''' <summary>
 ''' A message window: the text beside a warning ("varovani") or error ("chyba") icon, and one
-''' button that closes it. Every caller passes "", False, False, "", 30, False for the last six
-''' arguments, and nothing tells what they do, so they are unused.
+''' button that closes it. Button2 and Option1 to Option5 are ignored.
 ''' </summary>
 Public Class wpfDialog
     Inherits Window

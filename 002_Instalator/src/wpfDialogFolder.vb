@@ -2,8 +2,7 @@ Imports System.Windows
 
 ''' <summary>
 ''' The folder chooser of the install and uninstall windows, shown through the Windows folder
-''' browser. SystemFolders and UserFolders are kept as the callers set them, and nothing tells what
-''' they change.
+''' browser. SystemFolders and UserFolders are stored but do not change the dialog.
 ''' </summary>
 Public Class wpfDialogFolder
     Public Owner As Window

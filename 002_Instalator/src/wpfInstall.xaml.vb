@@ -50,8 +50,7 @@ Partial Public Class wpfInstall
 
         'ikona instalace
         If mySystem.Framework = 4 Then
-            Dim u As New Uri("/Inst" & App.SafeName & ";component/pics/" & App.SafeName & ".ico", UriKind.Relative)
-            Me.Icon = Instalator.myBitmap.UriToImageSource(u)
+            Me.Icon = Instalator.myBitmap.UriToImageSource(New Uri("/Inst" & App.SafeName & ";component/pics/" & App.SafeName & ".ico", UriKind.Relative))
         End If
         If App.SafeName = "MP3Loader" Or App.SafeName = "MusicEncyclopedia" Then
             imgIcon.Source = myBitmap.UriToImageSource(New Uri("/Inst" & App.SafeName & ";component/pics/" & App.SafeName & ".ico", UriKind.Relative))
@@ -97,13 +96,13 @@ Partial Public Class wpfInstall
         txtFolder.Text = InstallPath
 
         'kontrola existence zip v balíčku instalace
-        Dim sConvManifest As String() = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceNames()
+        Dim sResourceNames As String() = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceNames()
         Dim bSouborExistuje As Boolean
         Dim bZipChybi As Boolean
         For Each sF As myAppFiles In sFiles
             If sF.OnlyRemove = False Then
                 bSouborExistuje = False
-                For Each s In sConvManifest
+                For Each s In sResourceNames
                     ' A match at index 0 is treated as not found.
                     If s.IndexOf(sF.Name & "." & sF.Extension) > 0 Then
                         bSouborExistuje = True
@@ -256,15 +255,14 @@ Partial Public Class wpfInstall
     End Function
 
     Private Function GetVersion(FullFileName As String, Optional Size As Integer = 4) As String
-        Dim fv As FileVersionInfo = FileVersionInfo.GetVersionInfo(FullFileName)
-        Return ShortVersion(fv.FileVersion, Size)
+        Return ShortVersion(FileVersionInfo.GetVersionInfo(FullFileName).FileVersion, Size)
     End Function
 
     Private Function ShortVersion(ByVal Version As String, Size As Integer) As String
-        Dim atLeastTwoCommas As Boolean = Version.Split(".".ToCharArray).GetUpperBound(0) >= Size
-        Do While atLeastTwoCommas
+        Dim bTooManyParts As Boolean = Version.Split(".".ToCharArray).GetUpperBound(0) >= Size
+        Do While bTooManyParts
             Version = Version.Substring(0, Version.LastIndexOf("."))
-            atLeastTwoCommas = Version.Split(".".ToCharArray).GetUpperBound(0) >= Size
+            bTooManyParts = Version.Split(".".ToCharArray).GetUpperBound(0) >= Size
         Loop
         Return Version
     End Function
@@ -413,18 +411,18 @@ Partial Public Class wpfInstall
         dialog.SelectFolder = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         If dialog.ShowDialog = True Then
             Dim sErr As String
-            Dim dialog2 As wpfDialog
+            Dim errDialog As wpfDialog
             ' Paths shorter than five characters, such as "C:\" (3), are treated as a drive root.
             If vb.Len(dialog.SelectFolder) < 5 Then
                 sErr = "Do kořenového adresáře " & dialog.SelectFolder & " nemůžete instalovat. Vyberte nějakou složku v něm."
-                dialog2 = New wpfDialog(Nothing, sErr, Me.Title, "varovani", "Zavřít", "", False, False, "", 30, False)
-                dialog2.ShowDialog()
+                errDialog = New wpfDialog(Nothing, sErr, Me.Title, "varovani", "Zavřít", "", False, False, "", 30, False)
+                errDialog.ShowDialog()
                 Exit Sub
             Else
                 If myFolder.Exist(dialog.SelectFolder, False, True) = False Then
                     sErr = "Složka " & dialog.SelectFolder & " není přístupná. Vyberte jinou."
-                    dialog2 = New wpfDialog(Nothing, sErr, Me.Title, "varovani", "Zavřít", "", False, False, "", 30, False)
-                    dialog2.ShowDialog()
+                    errDialog = New wpfDialog(Nothing, sErr, Me.Title, "varovani", "Zavřít", "", False, False, "", 30, False)
+                    errDialog.ShowDialog()
                     Exit Sub
                 Else
                     InstallPath = dialog.SelectFolder
@@ -510,9 +508,7 @@ Partial Public Class wpfInstall
             Return CKB.IsChecked
         Else
             Dim d As New CheckedCallback(AddressOf GetChecked)
-            Dim b As Boolean
-            b = CBool(CKB.Dispatcher.Invoke(d, New Object() {CKB}))
-            Return b
+            Return CBool(CKB.Dispatcher.Invoke(d, New Object() {CKB}))
         End If
     End Function
 
@@ -553,11 +549,11 @@ Partial Public Class wpfInstall
         ' This handler runs on the UI thread, so the checkbox can be read directly.
         If ckbRun.IsChecked Then
             ShowInfo("Probíhá spouštění aplikace")
-            Dim uninst As New Process
+            Dim appProcess As New Process
             ' This is the full path stored during installation.
-            uninst.StartInfo.FileName = sFiles(0).Destination
-            uninst.StartInfo.WorkingDirectory = InstallPath
-            uninst.Start()
+            appProcess.StartInfo.FileName = sFiles(0).Destination
+            appProcess.StartInfo.WorkingDirectory = InstallPath
+            appProcess.Start()
         End If
 
         ShowInfo("--- INSTALACE DOKONČENA ---")
@@ -615,18 +611,18 @@ Partial Public Class wpfInstall
 
             'copy files
             ShowInfo("Soubor " & sFile & " je kopírován")
-            Dim bShouldIStay As Boolean = True
+            Dim bCopyFile As Boolean = True
             If sFiles(iPosition).Database = True And myFile.Exist(sDestinationFullFile) = True Then
 
                 Dim cDialogText As String = "Soubor " & sFile & " již existuje." & vbCrLf & "Chcete tuto databázi přepsat?"
                 ' This runs on the worker thread, so installation waits here until the question is
                 ' answered.
                 If MessageBox.Show(cDialogText, "Kopírování", MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.No Then
-                    bShouldIStay = False
+                    bCopyFile = False
                 End If
             End If
 
-            If bShouldIStay Then
+            If bCopyFile Then
 
                 ' Decompression and registration run only when myFile.Delete returns True.
                 If myFile.Delete(sDestinationFullFile, True, False) Then

@@ -18,13 +18,13 @@ Public Class wpfUninstall
         mySystem = New clsSystem
         ZJShareMem = New SharedMemory
 
-        Dim ImageSource As New System.Uri("/Inst" & App.SafeName & ";component/pics/" & App.SafeName & ".ico", UriKind.Relative)
+        Dim IconUri As New System.Uri("/Inst" & App.SafeName & ";component/pics/" & App.SafeName & ".ico", UriKind.Relative)
         If mySystem.Framework = 4 Then
-            Me.Icon = myBitmap.UriToImageSource(ImageSource)
+            Me.Icon = myBitmap.UriToImageSource(IconUri)
         End If
 
         If App.SafeName = "MP3Loader" Or App.SafeName = "MusicEncyclopedia" Then
-            imgIcon.Source = myBitmap.UriToImageSource(ImageSource)
+            imgIcon.Source = myBitmap.UriToImageSource(IconUri)
         Else
             imgIcon.Source = CType(System.Windows.Application.Current.FindResource(App.SafeName), System.Windows.Media.ImageSource)
         End If
@@ -97,8 +97,7 @@ Public Class wpfUninstall
     End Function
 
     Private Function GetVersion(ByVal FullFileName As String, Optional Size As Integer = 4) As String
-        Dim myFileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(FullFileName)
-        Return ShortVersion(myFileVersionInfo.FileVersion, Size)
+        Return ShortVersion(FileVersionInfo.GetVersionInfo(FullFileName).FileVersion, Size)
     End Function
 
     Private Function ShortVersion(ByVal Version As String, ByVal Size As Integer) As String
@@ -275,7 +274,7 @@ Public Class wpfUninstall
             lblDatabaze.Text = "Byly nalezeny tyto soubory k zálohování:"
         End If
 
-        ' Sub-options with no files to act on are disabled. Install loops only over the lists
+        ' Sub-options with no files to act on are disabled. Uninstall loops only over the lists
         ' found here, so a stale tick in a disabled box has no effect.
         If arrDatabaze.Count = 0 Then
             ckbDatBackup.IsEnabled = False
@@ -328,7 +327,7 @@ Public Class wpfUninstall
     End Sub
 
     'UNINSTALL
-    Private WithEvents bgwInstall As New System.ComponentModel.BackgroundWorker
+    Private WithEvents bgwUninstall As New System.ComponentModel.BackgroundWorker
     Private bBackup, bUninstall, bSetBackup, bDatBackup, bSetRemove, bDatRemove As Boolean
     Private BackupPath As String
 
@@ -355,7 +354,7 @@ Public Class wpfUninstall
 
         BackupPath = txtFolder.Text
 
-        bgwInstall.RunWorkerAsync()
+        bgwUninstall.RunWorkerAsync()
     End Sub
 
     Delegate Sub SetTextCallback(ByVal Text As String)
@@ -410,21 +409,21 @@ Public Class wpfUninstall
         End If
     End Function
 
-    Private Sub bgwInstall_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwInstall.DoWork
+    Private Sub bgwUninstall_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwUninstall.DoWork
         ShowInfo("--- ZAHÁJENÍ ODINSTALACE ---")
 
         Dim worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
         ' This must be set before the first ReportProgress call, or that call throws.
         worker.WorkerReportsProgress = True
 
-        Install(worker, e)
+        Uninstall(worker, e)
     End Sub
 
-    Private Sub bgwInstall_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgwInstall.ProgressChanged
+    Private Sub bgwUninstall_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgwUninstall.ProgressChanged
         pgbInstall.Value = e.ProgressPercentage
     End Sub
 
-    Private Sub bgwInstall_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwInstall.RunWorkerCompleted
+    Private Sub bgwUninstall_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwUninstall.RunWorkerCompleted
         ZJShareMem.ResetMemory()
 
         ShowInfo("--- ODINSTALACE DOKONČENA ---")
@@ -435,7 +434,7 @@ Public Class wpfUninstall
 
         btnNext.IsEnabled = True
     End Sub
-    Private Sub Install(ByVal worker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub Uninstall(ByVal worker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
         ' TotalSteps counts 2 for shortcuts and registry, one per removable program file, one per
         ' found database or settings file whether or not it is touched, and 1 for the installer
         ' copy. Example: 5 program files, 2 databases, 1 setting, with backup: 2+5+3+1 = 11. Step
