@@ -248,13 +248,13 @@ Public Class CoolProgressBar
 
     Private Sub DrawPercentText(ByVal e As System.Drawing.Graphics)
         Dim s As String
-        Dim myInt As Integer
+        Dim iPercent As Integer
         If Value > 0 Then
-            myInt = CInt(System.Math.Round(Value / Maximum * 100))
-            s = CStr(myInt)
+            iPercent = CInt(System.Math.Round(Value / Maximum * 100))
+            s = CStr(iPercent)
         Else
-            myInt = 0
-            s = CStr(myInt)
+            iPercent = 0
+            s = CStr(iPercent)
         End If
         s = s & "%"
         If m_bText <> "" Then s = m_bText & " " & s
@@ -272,18 +272,18 @@ Public Class CoolProgressBar
     Private Sub DrawText(ByVal e As System.Drawing.Graphics, ByVal sText As String)
         Dim fs As System.Drawing.SizeF
         fs = e.MeasureString(sText, Font)
-        Dim ii As Integer
+        Dim iBorderOffset As Integer
         Select Case BorderStyle
             Case BorderStyle.Fixed3D
-                ii = 3
+                iBorderOffset = 3
             Case Else
-                ii = 0
+                iBorderOffset = 0
         End Select
         Using ShadowBrush As New SolidBrush(m_ShadowColor), TextBrush As New SolidBrush(m_TextColor)
             e.DrawString(sText, Font, _
-              ShadowBrush, (Width - fs.Width) / 2, ((Height - fs.Height) / 2) - ii)
+              ShadowBrush, (Width - fs.Width) / 2, ((Height - fs.Height) / 2) - iBorderOffset)
             e.DrawString(sText, Font, _
-                TextBrush, ((Width - fs.Width) / 2) - 1, ((Height - fs.Height) / 2) - ii - 1)
+                TextBrush, ((Width - fs.Width) / 2) - 1, ((Height - fs.Height) / 2) - iBorderOffset - 1)
         End Using
     End Sub
 

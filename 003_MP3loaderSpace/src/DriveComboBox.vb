@@ -197,21 +197,21 @@ Partial Public Class DriveComboBox
     Private Sub LoadDrives()
         Dim LogicalDrives As String() = Directory.GetLogicalDrives
         Dim i As Integer
-        Dim slash As String
+        Dim DriveRoot As String
         Dim exists As Boolean
         Dim Drive As SysDrives
         Dim bFound As Boolean
-        For Each slash In LogicalDrives
+        For Each DriveRoot In LogicalDrives
             exists = False
             Drive = New SysDrives
             For Each Drive In Drives
-                If Microsoft.VisualBasic.Left(slash, 1) = Drive.Letter Then
+                If Microsoft.VisualBasic.Left(DriveRoot, 1) = Drive.Letter Then
                     exists = True
                     Exit For
                 End If
             Next
             If Not exists Then
-                AddDrive(slash)
+                AddDrive(DriveRoot)
             End If
         Next
         ' verify current sys drives installed
@@ -222,8 +222,8 @@ Partial Public Class DriveComboBox
             If Drives(i).Name = OffLine And OffLine <> "" Or Drives(i).Letter = "" Then  'OffLine disk and empty slots are kept
                 bFound = True
             Else
-                For Each slash In LogicalDrives
-                    If Drives(i).Letter = Microsoft.VisualBasic.Left(slash, 1) Then
+                For Each DriveRoot In LogicalDrives
+                    If Drives(i).Letter = Microsoft.VisualBasic.Left(DriveRoot, 1) Then
                         bFound = True
                         Exit For
                     End If
@@ -261,7 +261,6 @@ Partial Public Class DriveComboBox
         Dim d As DriveInfo
         Dim Drive As SysDrives
         Drive = New SysDrives
-        Dim ComboBoxItemName As String
         Dim Root As String
         Dim VolumeNameBuffer As String
         Dim FileSystemName As String
@@ -292,8 +291,7 @@ Partial Public Class DriveComboBox
             GetVolumeInformation(Root, VolumeNameBuffer, 255, Drive.Serial, 0, 0, FileSystemName, 255)
         End If
 
-        ComboBoxItemName = Drive.Letter & ": [" & Drive.Name & "] " & FormatSize(Drive.Total)
-        Me.ComboBox1.Items.Add(ComboBoxItemName)
+        Me.ComboBox1.Items.Add(Drive.Letter & ": [" & Drive.Name & "] " & FormatSize(Drive.Total))
 
         ReDim Preserve Drives(Drives.GetUpperBound(0) + 1)
         Drives(Drives.GetUpperBound(0)) = Drive

@@ -44,7 +44,7 @@ Public Class FileIcons
         Return GetIcon(Filename, ISize)
     End Function
     Public Sub GetFileIcons(ByRef lvwFiles As ListView)
-        Dim Counter As Integer, Start As Integer, strExt As String
+        Dim Counter As Integer, TypeCount As Integer, strExt As String
         Dim imlS As New ImageList
         Dim imlL As New ImageList
         Dim lst As New ListBox
@@ -59,12 +59,12 @@ Public Class FileIcons
 
         'Gets the system icons and adds them to
         'the the two image lists.
-        Start = UBound(FileTypes)
+        TypeCount = UBound(FileTypes)
         ' UBound 0 means the list was empty, and the image lists are not attached.
-        If Start = 0 Then
+        If TypeCount = 0 Then
             Exit Sub
         End If
-        For Counter = 1 To Start
+        For Counter = 1 To TypeCount
             With FileTypes(Counter)
                 strExt = .Filename
                 imlS.Images.Add(GetIcon(strExt, FileIcons.IconSize.Small))

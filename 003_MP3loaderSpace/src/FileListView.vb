@@ -172,10 +172,10 @@ Public Class FileListView
             If .SelectedItems.Count = 0 Or .SelectedItems.Count = .Items.Count Then
                 ShowFileSize(.Items.Count, SizeOfDir)
             Else
-                Dim FileList As ListViewItem
+                Dim FileItem As ListViewItem
                 Dim FileSize As Long
-                For Each FileList In .Items
-                    If FileList.Selected Then FileSize += New IO.FileInfo(FileList.Tag.ToString).Length
+                For Each FileItem In .Items
+                    If FileItem.Selected Then FileSize += New IO.FileInfo(FileItem.Tag.ToString).Length
                 Next
                 ShowFileSize(.SelectedItems.Count, FileSize)
             End If
@@ -228,11 +228,11 @@ Public Class FileListView
                 End If
                 If Not isImageInList(iKey) Then ListView1.SmallImageList.Images.Add(iKey, System.Drawing.Icon.ExtractAssociatedIcon(Soubor.FullName))
 
-                Dim FileList As ListViewItem = ListView1.Items.Add(Soubor.Name, iKey)
-                FileList.Tag = Soubor.FullName
+                Dim FileItem As ListViewItem = ListView1.Items.Add(Soubor.Name, iKey)
+                FileItem.Tag = Soubor.FullName
                 ' The size is shown in thousands of bytes, rounded. For example, 1234567 bytes
                 ' shows as "1,235".
-                FileList.SubItems.Add(Format((Soubor.Length / 1000), "###,###0"))
+                FileItem.SubItems.Add(Format((Soubor.Length / 1000), "###,###0"))
                 ' Only files that pass CheckFile count towards SizeOfDir, which is in bytes.
                 SizeOfDir += Soubor.Length
             End If
@@ -269,14 +269,14 @@ Public Class FileListView
 
     Private Function CheckFile(ByRef File As FileInfo) As Boolean
         If varFilters <> "" Then
-            Dim j As Boolean
+            Dim bMatched As Boolean
             For Each Pattern As String In Split(varFilters, ";")
                 If LCase(File.Name) Like LCase(Pattern) Then
-                    j = True
+                    bMatched = True
                     Exit For
                 End If
             Next
-            If j = False Then Return False
+            If bMatched = False Then Return False
         End If
 
         If Not File.Exists Then Return False
@@ -329,9 +329,9 @@ Public Class FileListView
         ' the total is worked out once after it, also for an empty list or a last item that kept
         ' its state.
         CountSelection = False
-        Dim Items As ListViewItem
-        For Each Items In ListView1.Items
-            Items.Selected = varSelect
+        Dim FileItem As ListViewItem
+        For Each FileItem In ListView1.Items
+            FileItem.Selected = varSelect
         Next
         CountSelection = True
         ListView1_ItemSelectionChanged(ListView1, Nothing)
@@ -340,8 +340,8 @@ Public Class FileListView
     Public Sub DeleteSelectedFiles()
         ' Deleted items stay in the list until the reload after the loop, so this enumeration is
         ' not disturbed.
-        For Each FI As ListViewItem In ListView1.SelectedItems
-            Dim StorageFILE As New IO.FileInfo(FI.Tag.ToString)
+        For Each FileItem As ListViewItem In ListView1.SelectedItems
+            Dim StorageFILE As New IO.FileInfo(FileItem.Tag.ToString)
             Dim SUCCESS As Boolean
             Do   'v pripade nekterych chyb povolena opakovana akce
                 SUCCESS = False 'provedeno v tele proto, ze po erroru docas. v exc handleru na false

@@ -15,13 +15,11 @@ Public Class FolderTreeView
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
             Dim TreeNode1 As TreeNode
             Dim TreeNode2 As TreeNode
-            Dim CompareTest As Integer
 
             TreeNode1 = CType(x, TreeNode)
             TreeNode2 = CType(y, TreeNode)
 
-            CompareTest = String.Compare(TreeNode1.Text, TreeNode2.Text)
-            Return CompareTest
+            Return String.Compare(TreeNode1.Text, TreeNode2.Text)
         End Function
     End Class
     Dim OneStart As Boolean
@@ -323,13 +321,13 @@ Public Class FolderTreeView
     End Function
 
     Private Sub ShowError(ByVal iErr As Integer, ByVal sText As String)
-        Dim S As String
+        Dim sLineBreak As String
         Dim Text As String
 
         ' Only the tooltip depends on ShowErrors. Each path is appended to sErrors, so the tooltip
         ' lists every failure since the last load.
         If bShowError = False Then Exit Sub
-        S = vbLf & vbCr
+        sLineBreak = vbLf & vbCr
 
         If iErr = 57 Then
             ' Error 57 is the code this class passes for a missing drive or folder. Every other
@@ -340,11 +338,11 @@ Public Class FolderTreeView
         End If
 
         If sErrors <> "" Then
-            sErrors = sErrors & S
+            sErrors = sErrors & sLineBreak
         End If
 
         sErrors = sErrors & sText
-        ToolTip1.Show(Text & S & sErrors, TreeView1, TreeView1.Left + 5, TreeView1.Top + TreeView1.Height - 35, 3000)
+        ToolTip1.Show(Text & sLineBreak & sErrors, TreeView1, TreeView1.Left + 5, TreeView1.Top + TreeView1.Height - 35, 3000)
     End Sub
 
     'Editing:
@@ -357,7 +355,7 @@ Public Class FolderTreeView
     End Sub
 
     Public Sub FolderSelect(ByVal Path As String)
-        Dim DT() As String
+        Dim PathParts() As String
         Dim aNode As TreeNode
         Dim oNode As TreeNode
         Dim oFound As Boolean
@@ -366,18 +364,18 @@ Public Class FolderTreeView
         If Path = "" Then Exit Sub
 
         ' Path must start with a drive root such as "D:\". For "D:\Music\Rock", sDisk becomes
-        ' "D:\" and DT is {"D:", "Music", "Rock"}.
+        ' "D:\" and PathParts is {"D:", "Music", "Rock"}.
         sDisk = Strings.Left(Path, 3)
 
         If LoadDisk() = False Then Exit Sub
 
         RaiseEvent DiskChanged(Strings.Left(sDisk, 1))
 
-        DT = Split(Path, "\")
+        PathParts = Split(Path, "\")
 
         oNode = New TreeNode
         For Each aNode In TreeView1.Nodes
-            If aNode.Text = DT(1) Then
+            If aNode.Text = PathParts(1) Then
                 oNode = aNode
                 ' Expanding runs BeforeExpand, which loads this node's children before the next
                 ' path segment is searched among them.
@@ -389,10 +387,10 @@ Public Class FolderTreeView
 
         If oFound = False Then Exit Sub
 
-        For I = 2 To UBound(DT)
+        For I = 2 To UBound(PathParts)
             oFound = False
             For Each aNode In oNode.Nodes
-                If aNode.Text = DT(I) Then
+                If aNode.Text = PathParts(I) Then
                     oNode = aNode
                     oNode.Expand()
                     oFound = True
@@ -409,10 +407,10 @@ Public Class FolderTreeView
     End Sub
 
     Public Function FolderCreate(ByVal Name As String) As Boolean
-        Dim Parent As System.Windows.Forms.TreeNode
+        Dim NewNode As System.Windows.Forms.TreeNode
 
-        Parent = New System.Windows.Forms.TreeNode()
-        Parent.Text = Name
+        NewNode = New System.Windows.Forms.TreeNode()
+        NewNode.Text = Name
 
         If IsNothing(TreeView1.SelectedNode) Then
             For Each child As TreeNode In TreeView1.Nodes
@@ -427,7 +425,7 @@ Public Class FolderTreeView
             Catch
                 Return False
             End Try
-            TreeView1.Nodes.Add(Parent)
+            TreeView1.Nodes.Add(NewNode)
         Else
             ' A folder never expanded holds only its placeholder, so its real subfolders are
             ' loaded first.
@@ -444,11 +442,11 @@ Public Class FolderTreeView
                 Return False
             End Try
 
-            TreeView1.SelectedNode.Nodes.Add(Parent)
+            TreeView1.SelectedNode.Nodes.Add(NewNode)
         End If
 
         ' Selecting the new node raises AfterSelect and therefore SelectionChanged.
-        TreeView1.SelectedNode = Parent
+        TreeView1.SelectedNode = NewNode
 
         Return True
     End Function

@@ -15,7 +15,7 @@ Class ListViewItemComparer
     End Sub
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-        Dim HodnotatA, HodnotaB As Date
+        Dim DateA, DateB As Date
         Dim FloatA, FloatB As Single
         Dim IntA, IntB As Integer
         Dim StrA, StrB As String
@@ -25,12 +25,12 @@ Class ListViewItemComparer
         Select Case sType
             Case "date"
                 ' CDate and CSng read text in the current culture.
-                HodnotatA = CDate(CType(x, ListViewItem).SubItems(iCol).Text)
-                HodnotaB = CDate(CType(y, ListViewItem).SubItems(iCol).Text)
+                DateA = CDate(CType(x, ListViewItem).SubItems(iCol).Text)
+                DateB = CDate(CType(y, ListViewItem).SubItems(iCol).Text)
                 If bAscending Then
-                    Return HodnotatA.CompareTo(HodnotaB)
+                    Return DateA.CompareTo(DateB)
                 Else
-                    Return HodnotaB.CompareTo(HodnotatA)
+                    Return DateB.CompareTo(DateA)
                 End If
             Case "single"
                 FloatA = CSng(CType(x, ListViewItem).SubItems(iCol).Text)

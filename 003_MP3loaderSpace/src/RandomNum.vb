@@ -20,14 +20,14 @@ Public Class RandomNum
         Do Until Hotovo = Max
             ' A repeat is thrown away and drawn again, so the last picks take more tries.
             Dim n As Integer = Losuj.Next(0, Max)
-            Dim test = False
+            Dim AlreadyDrawn = False
             For Each item In Losovany
                 If item = n + 1 Then
-                    test = True
+                    AlreadyDrawn = True
                     Exit For
                 End If
             Next
-            If test = False Then
+            If AlreadyDrawn = False Then
                 Losovany(Hotovo) = n + 1
                 Hotovo += 1
                 Return n

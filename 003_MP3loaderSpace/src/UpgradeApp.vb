@@ -144,9 +144,9 @@ Public Class UpgradeApp
     End Function
 
     Private Sub ThreadWorking(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles worker.DoWork
-        Dim CheckFile As String = TempFolder & "\" & If(GetFile.EndsWith(".ini"), WebAppName, "") & GetFile
+        Dim LocalFile As String = TempFolder & "\" & If(GetFile.EndsWith(".ini"), WebAppName, "") & GetFile
         Dim AppFile As String = WebAddress & "/" & GetFile
-        If Not KillFile(CheckFile, True, False) Then
+        If Not KillFile(LocalFile, True, False) Then
             Downloaded = False
             Exit Sub
         End If
@@ -166,7 +166,7 @@ Public Class UpgradeApp
             Downloaded = True
             Pripojeni = True
             'creating a new fileStream that will save the file
-            Dim fs As New FileStream(CheckFile, FileMode.Append) 'CheckFile - kam ukládám
+            Dim fs As New FileStream(LocalFile, FileMode.Append) 'LocalFile - kam ukládám
             Dim oRead As Byte()
             Dim iOffset As Integer = 0
             'start downloading
@@ -200,7 +200,7 @@ Public Class UpgradeApp
             Case "CheckNewVersion"
                 If Downloaded Then
                     ' New version (which is on web)
-                    Dim WebAppVersion As Integer = CInt(GetSettingINI(TempFolder & "\" & WebAppName & WebInfoFile, "zjsappver", WebAppName, 0))
+                    Dim WebAppVersion As Integer = GetSettingINI(TempFolder & "\" & WebAppName & WebInfoFile, "zjsappver", WebAppName, 0)
                     If WebAppVersion > 99 Then CisloNoveVerze = WebAppVersion.ToString.Substring(0, 1) & "." & WebAppVersion.ToString.Substring(1, 1) & "." & WebAppVersion.ToString.Substring(2, 1)
                     If WebAppVersion > appVersion Then
                         ' is new version.

@@ -207,7 +207,6 @@ End Function
 Public Function QueryRegValue(ByVal lngrootkey As Integer, ByVal strKey As String, ByVal strValName As String, Optional ByVal objDefault As String = "") As String
 
     Dim regkey As Microsoft.Win32.RegistryKey
-    Dim str As String
 
     regkey = GetRegKey(lngrootkey)
     Try
@@ -216,8 +215,7 @@ Public Function QueryRegValue(ByVal lngrootkey As Integer, ByVal strKey As Strin
             Return ""
         End If
 
-        str = CType(regkey.GetValue(strValName, objDefault), String)
-        QueryRegValue = str
+        QueryRegValue = CType(regkey.GetValue(strValName, objDefault), String)
 
         regkey.Close()
         regkey = Nothing

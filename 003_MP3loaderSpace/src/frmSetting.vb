@@ -61,7 +61,7 @@ Friend Class frmSetting
 
 #Region " nastaveni - nacteni "
     'nacte info 
-    Private Sub frmVyrobil_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSetting_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim m_Version As FileVersionInfo = FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location)
         With m_Version
             Me.lblApp.Text = .CompanyName & "  " & .ProductName & "  " & IIf(bLge, "verze", "version") & " " & .FileMajorPart & "." & _
@@ -269,8 +269,7 @@ Friend Class frmSetting
         If frmMain.IsFolder(drSet.DefaultFolder) Then
             Me.FBD.SelectedPath = drSet.DefaultFolder
         End If
-        Dim dlRep As DialogResult = Me.FBD.ShowDialog()
-        If dlRep = Windows.Forms.DialogResult.OK Then
+        If Me.FBD.ShowDialog() = Windows.Forms.DialogResult.OK Then
             drSet.DefaultFolder = Me.FBD.SelectedPath
             Me.txtPath.Text = Me.FBD.SelectedPath
         End If
@@ -287,17 +286,17 @@ Friend Class frmSetting
         Dim sFeld As String = If(bLge, "Výchozí velikost offline disku", "Default size of offline disk")
         ' 509 is used when the text is not numeric or lies outside 15 to 500,000. For example, 700
         ' is stored as 716,800,000 bytes.
-        Dim Default_Renamed As Long = 509
+        Dim SizeMB As Long = 509
         If IsNumeric(Me.txtSize.Text) Then
             ' CLng rounds decimals, so 14.6 becomes 15 and passes the range check.
-            Default_Renamed = CLng(Me.txtSize.Text)
-            If Default_Renamed < 15 Or Default_Renamed > 500000 Then
+            SizeMB = CLng(Me.txtSize.Text)
+            If SizeMB < 15 Or SizeMB > 500000 Then
                 MessageBox.Show(If(bLge, "Číslo je mimo rozsah", "Number is out of range") & " 15-500.000 : " & Me.txtSize.Text, sFeld, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
-                Default_Renamed = 509
+                SizeMB = 509
             End If
         End If
-        drSet.NowDiskSize = Default_Renamed * 1024000
-        Me.txtSize.Text = Default_Renamed.ToString()
+        drSet.NowDiskSize = SizeMB * 1024000
+        Me.txtSize.Text = SizeMB.ToString()
     End Sub
     Private Sub txtPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPath.Click
         Me.getSavePath()
@@ -309,20 +308,20 @@ Friend Class frmSetting
 #Region "Filtry"
 
 
-    Private Sub txtRFilter_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiskFilters.TextChanged
+    Private Sub txtDiskFilters_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiskFilters.TextChanged
         If Started = False Then Exit Sub
         drSet.DiskFilters = Me.txtDiskFilters.Text
     End Sub
 
-    Private Sub txtRFilter_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiskFilters.LostFocus
+    Private Sub txtDiskFilters_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiskFilters.LostFocus
         ' An empty filter becomes "*.*". Each pattern is then tried against the root of C:\, and
         ' if any pattern makes GetFiles throw, the whole filter falls back to "*.*".
         If drSet.DiskFilters = "" Then drSet.DiskFilters = "*.*"
-        Dim a() As String = Split(drSet.DiskFilters, ";")
+        Dim Patterns() As String = Split(drSet.DiskFilters, ";")
 
-        For i As Integer = 0 To a.Length - 1
+        For i As Integer = 0 To Patterns.Length - 1
             Try
-                Dim x() As String = Directory.GetFiles("C:\", a(i))
+                Dim x() As String = Directory.GetFiles("C:\", Patterns(i))
             Catch ex As Exception
                 drSet.DiskFilters = "*.*"
                 Exit For
@@ -333,19 +332,19 @@ Friend Class frmSetting
 
     End Sub
 
-    Private Sub txtLFilter_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMusicFilters.TextChanged
+    Private Sub txtMusicFilters_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMusicFilters.TextChanged
         If Started = False Then Exit Sub
         drSet.LocalFilters = Me.txtMusicFilters.Text
     End Sub
 
-    Private Sub txtLFilter_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMusicFilters.LostFocus
+    Private Sub txtMusicFilters_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMusicFilters.LostFocus
         If drSet.LocalFilters = "" Then drSet.LocalFilters = "*.*"
 
-        Dim a() As String = Split(drSet.LocalFilters, ";")
+        Dim Patterns() As String = Split(drSet.LocalFilters, ";")
 
-        For i As Integer = 0 To a.Length - 1
+        For i As Integer = 0 To Patterns.Length - 1
             Try
-                Dim x() As String = Directory.GetFiles("C:\", a(i))
+                Dim x() As String = Directory.GetFiles("C:\", Patterns(i))
             Catch ex As Exception
                 drSet.LocalFilters = "*.*"
                 Exit For
@@ -425,8 +424,7 @@ Friend Class frmSetting
         ' An empty path returns False before FileInfo is built, because FileInfo rejects an empty
         ' string. The result is True only for an existing file, not a folder.
         If File = "" Then Exit Function
-        Dim MyFile As New System.IO.FileInfo(File)
-        IsFile = MyFile.Exists
+        IsFile = New System.IO.FileInfo(File).Exists
     End Function
 
 End Class
