@@ -132,7 +132,7 @@ Public Class UpgradeApp
 
     Private Function GetSettingINI(ByVal fileINI As String, ByVal Category As String, ByVal Key As String, ByVal Vychozi As String) As String
         Dim sTemp As String
-        sTemp = New String(Chr(0), 255)
+        sTemp = New String(ControlChars.NullChar, 255)
         Dim StrLen As Integer = GetPrivateProfileString(Category, Key, Vychozi, sTemp, 255, fileINI)
         GetSettingINI = sTemp.Substring(0, StrLen)
     End Function

@@ -80,7 +80,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim progdir, cmd As String, xcl() As String
+        Dim progdir, cmd As String, args() As String
         Dim VER As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
         ' Only major.minor.build appear in the title; the revision part is left out.
         progTitle = "MP3 Loader " & CStr(VER.FileMajorPart) & "." & CStr(VER.FileMinorPart) & "." & CStr(VER.FileBuildPart)
@@ -109,10 +109,10 @@ Partial Friend Class frmMain
         xmlDisk = xmlDefDisk
         LoadSetting()
         cmd = ""
-        xcl = Environment.GetCommandLineArgs
+        args = Environment.GetCommandLineArgs
         ' Index 0 is the program path, so the first user argument is index 1; with no argument cmd
         ' stays empty.
-        If UBound(xcl) > 0 Then cmd = xcl(1)
+        If UBound(args) > 0 Then cmd = args(1)
         ' "/systray" is never taken as a catalogue path; any other argument naming an existing
         ' file replaces the default disk catalogue.
         If cmd <> "/systray" Then
@@ -128,52 +128,52 @@ Partial Friend Class frmMain
         If Me.WindowState = FormWindowState.Minimized Then
             Sleep()
         Else
-            Dim pph As Integer, txl As Integer, mct As Integer, fct As Integer, fcl As Integer
+            Dim listHeight As Integer, splitLeft As Integer, lowerTop As Integer, treeHeight As Integer, paneWidth As Integer
             If WinName = "8" Then
                 ' The side panels grow by half of any size above the 550 x 450 base, e.g. width
-                ' 750 gives fcl = 237 + 100 = 337 in this branch.
-                fcl = 237 + CInt((Me.Width - 550) / 2)
-                fct = 130 + CInt((Me.Height - 450) / 2)
+                ' 750 gives paneWidth = 237 + 100 = 337 in this branch.
+                paneWidth = 237 + CInt((Me.Width - 550) / 2)
+                treeHeight = 130 + CInt((Me.Height - 450) / 2)
                 frePercent.Width = Me.Width - 40
                 frePercent.Top = Me.Height - 110
-                pph = 160 + CInt((Me.Height - 480) / 2)
+                listHeight = 160 + CInt((Me.Height - 480) / 2)
                 freGraf.Width = frePercent.Width - 140
                 lblMax.Left = frePercent.Width - 86
             Else
-                fcl = 248 + CInt((Me.Width - 550) / 2)
-                fct = 144 + CInt((Me.Height - 450) / 2)
+                paneWidth = 248 + CInt((Me.Width - 550) / 2)
+                treeHeight = 144 + CInt((Me.Height - 450) / 2)
                 frePercent.Width = Me.Width - 24
                 frePercent.Top = Me.Height - 90
-                pph = 160 + CInt((Me.Height - 450) / 2)
+                listHeight = 160 + CInt((Me.Height - 450) / 2)
                 freGraf.Width = frePercent.Width - 104
                 lblMax.Left = frePercent.Width - 56
             End If
-            ' txl is the split line: the middle panels are right-aligned to it and the right-hand
+            ' splitLeft is the split line: the middle panels are right-aligned to it and the right-hand
             ' controls start at it; width 750 gives 388.
-            txl = 288 + CInt((Me.Width - 550) / 2) ' x ovl tl middle panel
-            mct = 200 + CInt((Me.Height - 450) / 2) ' horny okraj middle panel
-            muPan.Left = txl - muPan.Width
-            mdPan.Left = txl - mdPan.Width
-            mdPan.Top = mct
-            rPan.Left = txl
-            rPan.Width = fcl
-            tsLocalDisk.Width = fcl - freLD.Width - 8
-            tsRemovableDisk.Width = fcl - freRD.Width - 3
-            ftvLocal.Left = txl
-            ftvLocal.Height = fct
-            ftvLocal.Width = fcl - 2
-            flvLocal.Top = mct
-            flvLocal.Left = txl
-            flvLocal.Height = pph
-            flvLocal.Width = fcl - 2
-            tvwRD.Height = fct
-            tvwRD.Width = fcl
-            lvwRD.Top = mct
-            lvwRD.Height = pph
-            lvwRD.Width = fcl
-            freLF.Width = fcl - 2
-            freLF.Left = txl
-            freRF.Width = fcl
+            splitLeft = 288 + CInt((Me.Width - 550) / 2) ' x ovl tl middle panel
+            lowerTop = 200 + CInt((Me.Height - 450) / 2) ' horny okraj middle panel
+            muPan.Left = splitLeft - muPan.Width
+            mdPan.Left = splitLeft - mdPan.Width
+            mdPan.Top = lowerTop
+            rPan.Left = splitLeft
+            rPan.Width = paneWidth
+            tsLocalDisk.Width = paneWidth - freLD.Width - 8
+            tsRemovableDisk.Width = paneWidth - freRD.Width - 3
+            ftvLocal.Left = splitLeft
+            ftvLocal.Height = treeHeight
+            ftvLocal.Width = paneWidth - 2
+            flvLocal.Top = lowerTop
+            flvLocal.Left = splitLeft
+            flvLocal.Height = listHeight
+            flvLocal.Width = paneWidth - 2
+            tvwRD.Height = treeHeight
+            tvwRD.Width = paneWidth
+            lvwRD.Top = lowerTop
+            lvwRD.Height = listHeight
+            lvwRD.Width = paneWidth
+            freLF.Width = paneWidth - 2
+            freLF.Left = splitLeft
+            freRF.Width = paneWidth
             lblUsed.Left = freGraf.Left
             lblReady.Left = freGraf.Left + freGraf.Width / 2 - lblReady.Width / 2
             lblFree.Left = freGraf.Left + freGraf.Width - lblFree.Width

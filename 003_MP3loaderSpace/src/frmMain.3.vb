@@ -55,8 +55,7 @@ Partial Friend Class frmMain
         showPercentGraf()
     End Sub
     Private Sub Connected(ByVal Drive As DriveComboBox.SysDrives)
-        Dim Name As String = IIf(bLge, "načítání z přenosného disku", "reading from removable disk")
-        waitCursor(True, Name)
+        waitCursor(True, IIf(bLge, "načítání z přenosného disku", "reading from removable disk"))
 
         currDrive.Letter = Drive.Letter
         currDrive.Format = Drive.Format
@@ -109,12 +108,12 @@ Partial Friend Class frmMain
     End Sub
     Private Sub dcbRemovable_Loaded(ByVal ItemsCount As Integer) Handles dcbRemovable.Loaded
 
-        Dim Match As Boolean = True
+        Dim LastDiskMissing As Boolean = True
         ' Vybrání posledního přenosného disku
         If ItemsCount > 1 Then
             ' The window is minimized on a /systray start only when the last-used disk was not
             ' found among the drives.
-            If dcbRemovable.SelectDrive(LastSerial) Then Match = False
+            If dcbRemovable.SelectDrive(LastSerial) Then LastDiskMissing = False
         Else
             dcbRemovable.SelectDrive(0)
         End If
@@ -125,7 +124,7 @@ Partial Friend Class frmMain
         ' args(0) is the program path, so the first real argument is args(1).
         If UBound(args) > 0 Then comm = args(1)
 
-        If comm = "/systray" And Match Then
+        If comm = "/systray" And LastDiskMissing Then
             Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
         End If
     End Sub
@@ -143,10 +142,9 @@ Partial Friend Class frmMain
     End Sub
     Private Function getUsedBytesOfDisk() As Long
         Dim TotalBytes, FreeBytes, AvailFreeBytes As Long
-        Dim HDS As String = currDrive.Letter + ":"
 
         ' Skupinový výpočet všech získaných velikostí souborů
-        GetDiskFreeSpaceEx(HDS, AvailFreeBytes, TotalBytes, FreeBytes)
+        GetDiskFreeSpaceEx(currDrive.Letter + ":", AvailFreeBytes, TotalBytes, FreeBytes)
         ' Used is total minus all free bytes, not minus the bytes available to the current user.
         Return TotalBytes - FreeBytes
 
@@ -183,7 +181,7 @@ Partial Friend Class frmMain
     End Function
     Private Sub showPercentGraf()
 
-        Dim Width As Integer
+        Dim GrafWidth As Integer
         Dim Total, Ready, Used As Long
         Total = currDrive.Total
         Ready = currDrive.Ready
@@ -200,14 +198,14 @@ Partial Friend Class frmMain
         lblFree.Text = Format(Int((Total - Ready - Used) / 1000 + 0.5), "###,###0") + " kB"
 
         ' výpočet šífky na monitoru
-        Width = freGraf.Width - 1
+        GrafWidth = freGraf.Width - 1
 
         ' zobrazení čar
         ShapeUsed.Left = 1
-        ShapeUsed.Width = Width * (Used / Total)
+        ShapeUsed.Width = GrafWidth * (Used / Total)
         ShapeReady.Left = ShapeUsed.Width
         ' Keeps the computed width inside the Integer range accepted by Width.
-        If Width * (Ready / Total) < 2000000000 Then ShapeReady.Width = Width * (Ready / Total)
+        If GrafWidth * (Ready / Total) < 2000000000 Then ShapeReady.Width = GrafWidth * (Ready / Total)
 
         ' Zvýraznění velikosti připravených dat
         If Total < Ready + Used Then
@@ -224,10 +222,10 @@ Partial Friend Class frmMain
         Else
             ShapeFree.Visible = True
             ShapeFree.Left = ShapeUsed.Width + ShapeReady.Width
-            ShapeFree.Width = Width - ShapeFree.Left
+            ShapeFree.Width = GrafWidth - ShapeFree.Left
         End If
 
-        pLine.Left = Width / 2
+        pLine.Left = GrafWidth / 2
         pLine.Width = 1
     End Sub
     Private Sub miRefreshOff_Click(sender As Object, e As EventArgs) Handles miRefreshOff.Click
@@ -298,13 +296,13 @@ Partial Friend Class frmMain
         SaveDisk()
     End Sub
     Private Sub AskToSaveDisk()
-        Dim MadeFree As Boolean
+        Dim AskFirst As Boolean
         ' Zjištění zda-li soubor na disku již existuje nebo je rozpoznán
         If IsFile(xmlDisk) Then
             ' The default snapshot or a missing file always prompts. Otherwise the saved file is
             ' overwritten without asking if its stored mUsed differs from the current value.
             If xmlDisk = xmlDefDisk Then
-                MadeFree = True
+                AskFirst = True
             Else
                 ' Zjištění obsahu proměnných
                 Dim DataXML As NodeDataSet = New NodeDataSet
@@ -314,11 +312,11 @@ Partial Friend Class frmMain
                 If (currDrive.Used <> CLng(drDisc("mUsed"))) Then SaveDisk() ' existuje...nahradím
             End If
         Else
-            MadeFree = True
+            AskFirst = True
         End If
-        If MadeFree = True Then
-            Dim Text As String = IIf(bLge, "Nechcete nejdříve uložit data současného offline disku?", "Do you want to save data of current offline disk at first?")
-            If MessageBox.Show(Text, Me.tvwRD.Nodes(0).Text, _
+        If AskFirst = True Then
+            Dim SaveQuestion As String = IIf(bLge, "Nechcete nejdříve uložit data současného offline disku?", "Do you want to save data of current offline disk at first?")
+            If MessageBox.Show(SaveQuestion, Me.tvwRD.Nodes(0).Text, _
                     MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 AskWhereToSaveDisk()
             End If
@@ -509,9 +507,8 @@ Partial Friend Class frmMain
 
         ' Načtení souborů a porovnání s FILTERS
         If Not IsFolder(Path) Then Exit Function
-        Dim Files() As String = Directory.GetFiles(Path)
         Dim File, FName, Filter As String, Filtry() As String
-        For Each File In Files
+        For Each File In Directory.GetFiles(Path)
             FName = GetName(File)
             Filtry = Split(Filters, ";")
             For Each Filter In Filtry
@@ -565,16 +562,16 @@ Partial Friend Class frmMain
         ShowFileSize(lvwRD.Items.Count, Me.SizeOfDir)
     End Sub
     Private Sub ShowFileSize(ByVal Pocet As Integer, ByVal Velikost As Long)
-        Dim HKSF As String = " files take "
+        Dim CountText As String = " files take "
         If bLge Then
             ' Czech plural forms: 1 takes "soubor", 2 to 4 take "soubory", and 0 or more than 4
             ' take "souborů".
-            HKSF = IIf(Pocet = 1, " soubor má ", " soubory mají ")
-            If Pocet > 4 Or Pocet = 0 Then HKSF = " souborů má "
+            CountText = IIf(Pocet = 1, " soubor má ", " soubory mají ")
+            If Pocet > 4 Or Pocet = 0 Then CountText = " souborů má "
         Else
-            If Pocet = 1 Then HKSF = " file takes "
+            If Pocet = 1 Then CountText = " file takes "
         End If
-        chdFile.Text = CStr(Pocet) + HKSF + Format(Velikost / 1000000, "###0.0 MB")
+        chdFile.Text = CStr(Pocet) + CountText + Format(Velikost / 1000000, "###0.0 MB")
     End Sub
     Private Sub checkRDSelect()
         Dim Tagx As TagNode, Enabl As Boolean

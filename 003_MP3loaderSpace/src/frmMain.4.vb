@@ -91,22 +91,22 @@ Partial Friend Class frmMain
             End If
         Next
         Me.Cursor = Cursors.WaitCursor
-        Dim TreeNode As TagNode = CType(tvwRD.SelectedNode.Tag, TagNode)
-        For siF = 1 To UBound(TreeNode.Files)
+        Dim SelectedTag As TagNode = CType(tvwRD.SelectedNode.Tag, TagNode)
+        For siF = 1 To UBound(SelectedTag.Files)
             For Each LVI As ListViewItem In lvwRD.Items
                 ' List items carry the file's source path in Tag, which is how they are matched to
                 ' the node's file entries.
-                If LVI.Tag.ToString = TreeNode.Files(siF).Path And LVI.Selected Then
-                    Select Case TreeNode.Files(siF).Index
+                If LVI.Tag.ToString = SelectedTag.Files(siF).Path And LVI.Selected Then
+                    Select Case SelectedTag.Files(siF).Index
                         Case 1
-                            TreeNode.Files(siF).Index = 3
-                            currDrive.Used -= TreeNode.Files(siF).Size
-                            TreeNode.Files(siF).Size = 0
+                            SelectedTag.Files(siF).Index = 3
+                            currDrive.Used -= SelectedTag.Files(siF).Size
+                            SelectedTag.Files(siF).Size = 0
                         Case 2
-                            TreeNode.Files(siF).Index = 0
-                            TreeNode.Files(siF).Path = ""
-                            currDrive.Ready -= TreeNode.Files(siF).Size
-                            TreeNode.Files(siF).Size = 0
+                            SelectedTag.Files(siF).Index = 0
+                            SelectedTag.Files(siF).Path = ""
+                            currDrive.Ready -= SelectedTag.Files(siF).Size
+                            SelectedTag.Files(siF).Size = 0
                         Case 3
                             Me.Cursor = Cursors.Default
                             MsgBox(IIf(bLge, "Soubor ", "File ") & UCase(LVI.Text) & IIf(bLge, " již byl označen jako smazaný.", " has been already marked as deleted.") & NR & IIf(bLge, "Během transferu bude odstraněn fyzicky.", "During transfer will be deleted physically."), MsgBoxStyle.Information, IIf(bLge, "Odstranění vybraného", "Delete selection"))
@@ -115,7 +115,7 @@ Partial Friend Class frmMain
             Next
         Next
         ' The changed copy is stored back in the node's tag so the changes are kept.
-        tvwRD.SelectedNode.Tag = TreeNode
+        tvwRD.SelectedNode.Tag = SelectedTag
         getRFiles()
         showPercentGraf()
         Me.Cursor = Cursors.Default
@@ -201,10 +201,10 @@ Partial Friend Class frmMain
         AddRFiles(addPath, selNode)
         If Directory.GetDirectories(addPath).Length = 0 Then Exit Sub
         Dim SubDirs As String() = Directory.GetDirectories(addPath)
-        Dim Dirs As String
+        Dim SubDir As String
         If Not Randomly Then
-            For Each Dirs In SubDirs
-                AddRDirs(Dirs, selNode, Randomly)
+            For Each SubDir In SubDirs
+                AddRDirs(SubDir, selNode, Randomly)
             Next
         Else
             ' In random mode one subfolder is picked at each level, so a single chain of folders
@@ -219,8 +219,7 @@ Partial Friend Class frmMain
 
     Private Sub AddRFiles(ByVal fromPath As String, ByRef toNode As TreeNode)
         Dim MusicNode As TagNode = CType(toNode.Tag, TagNode)
-        Dim streamFiles As String() = Directory.GetFiles(fromPath)
-        For Each streamFile As String In streamFiles
+        For Each streamFile As String In Directory.GetFiles(fromPath)
             If CheckFile(streamFile) And checkFileByFilters(drSet.LocalFilters, GetName(streamFile)) Then
                 Dim FileDetail As TagFiles
                 With FileDetail
@@ -230,17 +229,17 @@ Partial Friend Class frmMain
                     ' CInt throws OverflowException for a file larger than Integer.MaxValue bytes.
                     .Size = CInt(FileLen(streamFile))
                 End With
-                ' Found = True means no file of that name is in the folder yet.
-                Dim Found As Boolean = True
+                ' IsNew = True means no file of that name is in the folder yet.
+                Dim IsNew As Boolean = True
                 Dim Counter As Integer
                 For Counter = 1 To UBound(MusicNode.Files)
                     If LCase(MusicNode.Files(Counter).Name) = LCase(FileDetail.Name) Then
-                        Found = False : Exit For
+                        IsNew = False : Exit For
                     End If
                 Next
                 ' If the loop ended without a match, Counter is UBound + 1; e.g. UBound 3 leaves
                 ' Counter 4, so the array grows to 0..4 and the file goes into slot 4.
-                If Found Then
+                If IsNew Then
                     ReDim Preserve MusicNode.Files(Counter)
                     MusicNode.Files(Counter) = FileDetail
                     currDrive.Ready += FileDetail.Size
@@ -304,8 +303,7 @@ Partial Friend Class frmMain
             MenuItemSelAll(miRDSelAll, IIf(lvwRD.SelectedItems.Count = lvwRD.Items.Count, True, False))
             ' A drive named "OffLine disk" is read-only: nothing can be copied from it or played.
             Dim onlyReadDisk As Boolean = IIf(dcbRemovable.SelectedDrive().Name = "OffLine disk", True, False)
-            Dim SelectedNode As TagNode = CType(tvwRD.SelectedNode.Tag, TagNode)
-            For Each NodesFile As TagFiles In SelectedNode.Files
+            For Each NodesFile As TagFiles In CType(tvwRD.SelectedNode.Tag, TagNode).Files
                 ' The menu is set from the state of the first selected file only.
                 If NodesFile.Path = lvwRD.SelectedItems(0).Tag.ToString Then
                     miRDCopyFile.Enabled = IIf(NodesFile.Index = 1 And Not onlyReadDisk, True, False)
@@ -323,15 +321,15 @@ Partial Friend Class frmMain
         SelectAllLVItems(lvwRD)
     End Sub
 
-    Private Sub SelectAllLVItems(ByRef LVI As ListView)
+    Private Sub SelectAllLVItems(ByRef TargetList As ListView)
         ' Toggles: if every item is selected, all are deselected; otherwise all are selected.
-        Dim mbrSet As Boolean = IIf(LVI.SelectedItems.Count = LVI.Items.Count, False, True)
+        Dim SelectItems As Boolean = IIf(TargetList.SelectedItems.Count = TargetList.Items.Count, False, True)
         ' Stops the size sum in lvwRD_ItemSelectionChanged from running for every item; it runs
         ' again once the last item is reached.
         CountSelection = False
-        For Each lvItems As ListViewItem In LVI.Items
-            If lvItems.Index = LVI.Items.Count - 1 Then CountSelection = True
-            lvItems.Selected = mbrSet
+        For Each lvItems As ListViewItem In TargetList.Items
+            If lvItems.Index = TargetList.Items.Count - 1 Then CountSelection = True
+            lvItems.Selected = SelectItems
         Next
     End Sub
 
@@ -368,19 +366,19 @@ Partial Friend Class frmMain
         End If
         If e.KeyData = (Keys.A Or Keys.Control) Then SelectAllLVItems(lvwRD)
         If e.KeyData = Keys.Insert Or e.KeyData = Keys.Space Then
-            Dim x, y, z As Integer
-            y = lvwRD.Items.Count : x = lvwRD.SelectedIndices.Count
-            If y = 0 Then Exit Sub
+            Dim SelCount, ItemCount, ToggleIndex As Integer
+            ItemCount = lvwRD.Items.Count : SelCount = lvwRD.SelectedIndices.Count
+            If ItemCount = 0 Then Exit Sub
             ' Insert or Space toggles the item after the last selected one; with no selection, or
             ' at the end of the list, it toggles the last item. E.g. 5 items with index 4
-            ' selected: z becomes 5, is limited to 4, and item 4 is deselected.
-            If x = 0 Then
-                lvwRD.Items(y - 1).Selected = Not lvwRD.Items(y - 1).Selected
+            ' selected: ToggleIndex becomes 5, is limited to 4, and item 4 is deselected.
+            If SelCount = 0 Then
+                lvwRD.Items(ItemCount - 1).Selected = Not lvwRD.Items(ItemCount - 1).Selected
             Else
-                z = lvwRD.SelectedIndices(x - 1)
-                z += 1
-                If z = y Then z = y - 1
-                lvwRD.Items(z).Selected = Not lvwRD.Items(z).Selected
+                ToggleIndex = lvwRD.SelectedIndices(SelCount - 1)
+                ToggleIndex += 1
+                If ToggleIndex = ItemCount Then ToggleIndex = ItemCount - 1
+                lvwRD.Items(ToggleIndex).Selected = Not lvwRD.Items(ToggleIndex).Selected
             End If
         End If
     End Sub
@@ -428,9 +426,9 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         Dim isDeleted As Boolean
-        ' CountNodes counts files marked deleted, so a run with only deletions goes ahead even
+        ' CountDeletedFiles counts files marked deleted, so a run with only deletions goes ahead even
         ' when Ready is 0.
-        If CountNodes(tvwRD.Nodes(0)) > 0 Then isDeleted = True
+        If CountDeletedFiles(tvwRD.Nodes(0)) > 0 Then isDeleted = True
         If currDrive.Ready = 0 And Not isDeleted Then
             MsgBox(IIf(bLge, "Nejsou připravené soubory k synchronizaci.", "No ready files to synchronize."), MsgBoxStyle.Information, StrMsg)
             Exit Sub
@@ -453,15 +451,15 @@ Partial Friend Class frmMain
     ''' Counts files with Index 3 in the subtree; the running count is passed down to each child and
     ''' returned.
     ''' </summary>
-    Private Function CountNodes(ByVal subNode As TreeNode, Optional ByVal TotalReady As Long = 0) As Long
+    Private Function CountDeletedFiles(ByVal subNode As TreeNode, Optional ByVal DeletedCount As Long = 0) As Long
         Dim mNode As TagNode = CType(subNode.Tag, TagNode)
         For Each mFile As TagFiles In mNode.Files
-            If mFile.Index = 3 Then TotalReady += 1
+            If mFile.Index = 3 Then DeletedCount += 1
         Next
         For Each iNode As TreeNode In subNode.Nodes
-            TotalReady = CountNodes(iNode, TotalReady)
+            DeletedCount = CountDeletedFiles(iNode, DeletedCount)
         Next
-        Return TotalReady
+        Return DeletedCount
     End Function
 
     Private Sub miRDCopyFile_Click(sender As Object, e As EventArgs) Handles miRDCopyFile.Click

@@ -29,7 +29,7 @@ Partial Friend Class frmMain
         End If
         Dim ItemX As ListViewItem
         Dim Node As TagNode = tvwRD.SelectedNode.Tag
-        Dim FileX As TagFiles, ALng As Integer
+        Dim FileX As TagFiles, NewIndex As Integer
         ' Slot 0 stays empty and files go in from index 1, so an upper bound of 0 means nothing
         ' was collected.
         ReDim Trans.Files(0)
@@ -40,12 +40,12 @@ Partial Friend Class frmMain
                     ' Only entries with Index 1 in the selected node are copied. Other entries
                     ' with a matching name are ignored.
                     If GetName(FileX.Path) = ItemX.Text And FileX.Index = 1 Then
-                        ALng = UBound(Trans.Files) + 1
+                        NewIndex = UBound(Trans.Files) + 1
                         ' Files and Sizes are grown together so the same index pairs a path with
                         ' its size.
-                        ReDim Preserve Trans.Files(ALng), Trans.Sizes(ALng)
-                        Trans.Files(ALng) = FileX.Path
-                        Trans.Sizes(ALng) = FileX.Size
+                        ReDim Preserve Trans.Files(NewIndex), Trans.Sizes(NewIndex)
+                        Trans.Files(NewIndex) = FileX.Path
+                        Trans.Sizes(NewIndex) = FileX.Size
                     End If
                 Next
             End If
@@ -198,11 +198,11 @@ Partial Friend Class frmMain
         MenuItemSelAll(miLDSelAll, IIf(flvLocal.GetSelectedFiles.Count = flvLocal.GetAllFiles.Count, True, False))
     End Sub
 
-    Private Sub MenuItemSelAll(ByVal LVW As ToolStripMenuItem, ByVal Selected As Boolean)
+    Private Sub MenuItemSelAll(ByVal MenuItem As ToolStripMenuItem, ByVal Selected As Boolean)
         If Selected Then
-            LVW.Text = IIf(bLge, "Odoznačit všechny soubory", "Unselect all files")
+            MenuItem.Text = IIf(bLge, "Odoznačit všechny soubory", "Unselect all files")
         Else
-            LVW.Text = IIf(bLge, "Vybrat všechny soubory", "Select all files")
+            MenuItem.Text = IIf(bLge, "Vybrat všechny soubory", "Select all files")
         End If
     End Sub
 
@@ -435,7 +435,7 @@ Partial Friend Class frmMain
             ' For a quoted path the closing quote is searched from position 3, and the text
             ' between the quotes is checked. Example: "C:\w.exe" /x gives i = 10 and Mid(…, 2, 8)
             ' = C:\w.exe.
-            Dim i As Integer = InStr(3, drSet.PlayerPath, Chr(34))
+            Dim i As Integer = InStr(3, drSet.PlayerPath, ControlChars.Quote)
             If i = 0 Then
                 bIs = IsFile(drSet.PlayerPath)
             Else

@@ -53,39 +53,39 @@ Partial Friend Class frmMain
         ' reaches the tree node through the write-back below.
         Dim tNode As TagNode = thisNode.Tag
         Dim tFile As TagFiles
-        Dim nSize As Integer = 0
-        Dim co As DataRow
-        Dim ts As String
-        Dim NotEmpty As Boolean = False
-        Dim Files() As String
+        Dim NewIndex As Integer = 0
+        Dim FileRow As DataRow
+        Dim Filter As String
+        Dim HasMusic As Boolean = False
+        Dim Filters() As String
 
         ' Slot 0 stays empty and real files start at index 1.
         ReDim tNode.Files(0)
-        For Each co In thisChilds
-            tFile.Index = co("fIndex")       'file = file
-            tFile.Path = co("fPath").ToString
-            tFile.Name = co("fName").ToString
-            tFile.Size = co("fSize")
-            nSize = UBound(tNode.Files) + 1
-            ReDim Preserve tNode.Files(nSize)
-            tNode.Files(nSize) = tFile
+        For Each FileRow In thisChilds
+            tFile.Index = FileRow("fIndex")       'file = file
+            tFile.Path = FileRow("fPath").ToString
+            tFile.Name = FileRow("fName").ToString
+            tFile.Size = FileRow("fSize")
+            NewIndex = UBound(tNode.Files) + 1
+            ReDim Preserve tNode.Files(NewIndex)
+            tNode.Files(NewIndex) = tFile
             ' Once one file matches, the filters are not checked for the rest. "*.*" and "*" are
             ' skipped because they would match every file.
-            If NotEmpty = False Then
-                Files = Split(drSet.DiskFilters, ";")
-                For Each ts In Files
-                    If ts <> "*.*" And ts <> "*" Then
-                        If tFile.Name Like ts Then
-                            NotEmpty = True
+            If HasMusic = False Then
+                Filters = Split(drSet.DiskFilters, ";")
+                For Each Filter In Filters
+                    If Filter <> "*.*" And Filter <> "*" Then
+                        If tFile.Name Like Filter Then
+                            HasMusic = True
                         End If
                     End If
-                Next ts
+                Next Filter
             End If
         Next
         thisNode.Tag = tNode
         ' True when at least one file name matches a specific disk filter. A node with no child
         ' rows returns False.
-        Return NotEmpty
+        Return HasMusic
     End Function
 
     Private Sub lblMax_Click(sender As System.Object, e As System.EventArgs) Handles lblMax.Click
@@ -117,12 +117,10 @@ Partial Friend Class frmMain
     End Sub
 
     Private Function FormatSize(Size As Long) As String
-        Dim stest As String
         Dim Creturn As String
         Dim tLen As Integer
 
-        stest = Trim(Str(Size))
-        tLen = Len(stest)
+        tLen = Len(Trim(Str(Size)))
 
         ' Thresholds count decimal digits, but the divisors are 1024-based. For example,
         ' 1,500,000,000 bytes has 10 digits and gives 1500000000 / 1024000000 = 1.46, shown as " 1
@@ -145,12 +143,12 @@ XX:     Return Creturn
 
         lngLngId = &H400
         lngGetType = &H1001
-        strLngRet = New String(Chr(0), 256)
+        strLngRet = New String(ControlChars.NullChar, 256)
         ' &H400 is LOCALE_USER_DEFAULT and &H1001 is LOCALE_SENGLANGUAGE. The returned length
         ' includes the terminating null, hence lngRet - 1 below.
         lngRet = GetLocaleInfo(lngLngId, lngGetType, strLngRet, Len(strLngRet))
-        Dim tLng As Boolean
-        tLng = IIf(Strings.Left(strLngRet, lngRet - 1) = "Czech", True, False)
+        Dim IsCzechLocale As Boolean
+        IsCzechLocale = IIf(Strings.Left(strLngRet, lngRet - 1) = "Czech", True, False)
 
         ' ** CHECK registry's language 1st **
         Dim SubKey As String
@@ -162,7 +160,7 @@ XX:     Return Creturn
 
         ' A non-empty registry value overrides the system language, and any value other than
         ' "Czech" selects English. The outcome is stored in bLge.
-        bLge = IIf(Language = "", tLng, IIf(Language = "Czech", True, False))
+        bLge = IIf(Language = "", IsCzechLocale, IIf(Language = "Czech", True, False))
     End Function
     ''' <summary>
     ''' Reads bLge, so the language must be decided before this runs.
@@ -483,13 +481,11 @@ XX:     Return Creturn
     End Function
 
     Public Function GetName(ByRef FullNamePath As String) As String
-        Dim mKeep() As String
-        Dim vys As String
+        Dim Parts() As String
         If FullNamePath = "" Then Return ""
         ' A trailing backslash gives an empty name, e.g. "D:\" returns "".
-        mKeep = Split(FullNamePath, "\")
-        vys = mKeep(UBound(mKeep))
-        Return vys
+        Parts = Split(FullNamePath, "\")
+        Return Parts(UBound(Parts))
     End Function
 
     Public Function GetPath(ByRef FullNamePath As String) As String

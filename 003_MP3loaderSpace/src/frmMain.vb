@@ -23,7 +23,7 @@ Partial Friend Class frmMain
         Do While Culture.Parent.Name <> ""
             Culture = Culture.Parent
         Loop
-        lpLCData = Strings.Left(Culture.EnglishName & Chr(0), cchData)
+        lpLCData = Strings.Left(Culture.EnglishName & ControlChars.NullChar, cchData)
         Return Len(lpLCData)
     End Function
 

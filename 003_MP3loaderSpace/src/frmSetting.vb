@@ -366,7 +366,7 @@ Friend Class frmSetting
             ' The command must start with a quoted path. Mid takes the text between the first
             ' quote and the next quote found from position 3. Without a closing quote the length
             ' is negative and Mid throws.
-            If Not Me.IsFile(Mid(s, 2, InStr(3, s, Chr(34)) - 2)) Then s = ""
+            If Not Me.IsFile(Mid(s, 2, InStr(3, s, ControlChars.Quote) - 2)) Then s = ""
         End If
         If s = "" Then
             MsgBox(IIf(bLge, "Přehrávač Winamp není nainstalován.", "Winamp player is NOT installed."), MsgBoxStyle.Information, IIf(bLge, "Přehrávač", "Player"))
@@ -388,7 +388,7 @@ Friend Class frmSetting
         If IsFile(s) = True Then
             ' Paths are kept in quotes, as in cmdPath_Click, so a path with spaces stays one
             ' argument.
-            Me.txtPlayer.Text = Chr(34) & s & Chr(34)
+            Me.txtPlayer.Text = ControlChars.Quote & s & ControlChars.Quote
         Else
             MsgBox(IIf(bLge, "Přehrávač Windows Media Player není nainstalován.", "Windows Media Player is NOT installed."), MsgBoxStyle.Information, IIf(bLge, "Přehrávač", "Player"))
             Me.rbnManually.Checked = True
@@ -409,7 +409,7 @@ Friend Class frmSetting
         Me.OFD.Title = IIf(bLge, "Hudební přehrávač", "Music Player")
         Me.OFD.Filter = IIf(bLge, "Aplikace", "Applications") & "   (*.exe)|*.exe"
         If Me.OFD.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Me.txtPlayer.Text = Chr(34) & Me.OFD.FileName & Chr(34)
+            Me.txtPlayer.Text = ControlChars.Quote & Me.OFD.FileName & ControlChars.Quote
         End If
     End Sub
 

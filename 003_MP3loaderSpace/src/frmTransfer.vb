@@ -163,12 +163,12 @@ Friend Class frmTransfer
             bgw.ReportProgress(CInt(CDbl(CLng(Ready + Trans.Sizes(i) / 2)) / CDbl(Total) * 100.0))
             Dim old As New System.IO.FileInfo(Trans.Files(i))
             SetDirText(old)
-            Dim iof As New System.IO.FileInfo(Trans.toPath & GetName(Trans.Files(i)))
-            SetFileText(iof)
+            Dim New_File As New System.IO.FileInfo(Trans.toPath & GetName(Trans.Files(i)))
+            SetFileText(New_File)
             Try
-                old.CopyTo(iof.FullName)
+                old.CopyTo(New_File.FullName)
             Catch ex As Exception
-                Select Case Except(Err.Number, ex, iof.FullName, sCopyFile)
+                Select Case Except(Err.Number, ex, New_File.FullName, sCopyFile)
                     ' Stepping i back makes Next repeat the same file, before anything is counted.
                     ' Result 2 leaves without setting Zavrit, and the completed handler still
                     ' closes the form. Result 3 counts the file as done.
@@ -319,10 +319,10 @@ Friend Class frmTransfer
 
     Private Function DeleteFiles(ByVal subNode As TreeNode, Optional ByVal TotalReady As Long = 0) As Long
         Dim thisTag As frmMain.TagNode = CType(subNode.Tag, frmMain.TagNode)
-        Dim fnd As Integer
-        For fnd = 1 To UBound(thisTag.Files)
-            If thisTag.Files(fnd).Index = 3 Then
-                Dim File_del As New IO.FileInfo(thisTag.Files(fnd).Path)
+        Dim i As Integer
+        For i = 1 To UBound(thisTag.Files)
+            If thisTag.Files(i).Index = 3 Then
+                Dim File_del As New IO.FileInfo(thisTag.Files(i).Path)
                 SetFileText(File_del)
                 SetDirText(File_del)
                 Dim again As Boolean
@@ -349,13 +349,13 @@ Friend Class frmTransfer
                 ' tagged 3. Progress counts one per file tagged 3 either way, matching Total from
                 ' CountNodes with 3.
                 If err_nr = 0 Then
-                    thisTag.Files(fnd).Index = 0
-                    thisTag.Files(fnd).Path = ""
+                    thisTag.Files(i).Index = 0
+                    thisTag.Files(i).Path = ""
                 End If
             End If
             ' The tag is stored back before leaving, so the node keeps the marks changed so far.
             If Zavrit Then subNode.Tag = thisTag : Exit Function
-        Next fnd
+        Next i
         subNode.Tag = thisTag
         Return TotalReady
     End Function
@@ -412,17 +412,17 @@ Friend Class frmTransfer
                 bgw.ReportProgress(CInt(CDbl(CLng(TotalReady + thisTag.Files(i).Size / 2)) / CDbl(Total) * 100.0))
                 Dim File_src As New IO.FileInfo(thisTag.Files(i).Path)
                 SetDirText(File_src)
-                Dim File_dec As New IO.FileInfo(thisTag.Path & "\" & thisTag.Files(i).Name)
-                SetFileText(File_dec)
+                Dim File_dest As New IO.FileInfo(thisTag.Path & "\" & thisTag.Files(i).Name)
+                SetFileText(File_dest)
                 Dim again As Boolean
                 Dim err_nr As Integer = False
                 Do
                     again = False
                     err_nr = False
                     Try
-                        File_src.CopyTo(File_dec.FullName)
+                        File_src.CopyTo(File_dest.FullName)
                     Catch ex As Exception
-                        err_nr = Except(Err.Number, ex, File_dec.FullName, sCopyFile)
+                        err_nr = Except(Err.Number, ex, File_dest.FullName, sCopyFile)
                         Select Case err_nr
                             Case 1
                                 again = True
@@ -438,7 +438,7 @@ Friend Class frmTransfer
                 ' destination.
                 If err_nr = 0 Then
                     thisTag.Files(i).Index = 1
-                    thisTag.Files(i).Path = File_dec.FullName
+                    thisTag.Files(i).Path = File_dest.FullName
                 End If
             End If
             If Zavrit Then subNode.Tag = thisTag : Exit Function
@@ -620,7 +620,7 @@ Friend Class frmTransfer
             Or s = "/" _
             Or s = "!" _
             Or s = "?" _
-            Or s = Chr(34) _
+            Or s = ControlChars.Quote _
             Or s = ">" _
             Or s = "<" Then
                 ok = False
