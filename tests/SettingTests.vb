@@ -11,8 +11,7 @@ Public Class SettingTests
         MP3loaderSpace.clsELVIVEXRegistry.CreateValue(0, "Winamp.File\shell\enqueue\command", "", """" & Player & """ /ADD ""%1""")
         Dim Licence As String = "", About As String = ""
         WithMain(Sub(Main)
-                     Answer(Sub(Dialog As Form)
-                                Dim Setting As frmSetting = Dialog
+                     Answer(Sub(Setting As frmSetting)
                                 ' Apply and Cancel must lie inside the dialog as it is shown, or no user can reach them.
                                 Assert.True(Setting.ClientRectangle.Contains(Setting.cmdSave.Bounds), "Apply is out of the dialog")
                                 Assert.True(Setting.ClientRectangle.Contains(Setting.cmdCancel.Bounds), "Cancel is out of the dialog")
@@ -28,11 +27,11 @@ Public Class SettingTests
                                 Setting.rbnWinamp.Checked = True
                                 Setting.BeginInvoke(Sub() Run(Setting.lblLic, "OnClick", EventArgs.Empty))
                             End Sub,
-                            Sub(Report As Form)
-                                Licence = CType(Report, frmReport).txtReport.Text
-                                Report.Close()
+                            Sub(Report As frmReport)
+                                Licence = Report.txtReport.Text
+                                Report.DialogResult = DialogResult.Cancel
                             End Sub,
-                            Sub(Setting As Form) CType(Setting, frmSetting).cmdSave.PerformClick())
+                            Sub(Setting As frmSetting) Setting.cmdSave.PerformClick())
                      Main.btnSetting.PerformClick()
                      Dim Saved As SettingDataSet.tabSettingRow = GetField(Main, "drSet")
                      Assert.False(Saved.AutoUpdate)
@@ -62,15 +61,15 @@ Public Class SettingTests
         Try
             WithMain(Sub(Main)
                          Root = CType(GetField(Main, "drSet"), SettingDataSet.tabSettingRow).RootFolder
-                         Answer(Sub(Setting As Form)
-                                    CType(Setting, frmSetting).txtRoot.Text = Root & "Changed"
-                                    Setting.BeginInvoke(Sub() Run(CType(Setting, frmSetting).lblLic, "OnClick", EventArgs.Empty))
+                         Answer(Sub(Setting As frmSetting)
+                                    Setting.txtRoot.Text = Root & "Changed"
+                                    Setting.BeginInvoke(Sub() Run(Setting.lblLic, "OnClick", EventArgs.Empty))
                                 End Sub,
-                                Sub(Report As Form)
-                                    Licence = CType(Report, frmReport).txtReport.Text
-                                    Report.Close()
+                                Sub(Report As frmReport)
+                                    Licence = Report.txtReport.Text
+                                    Report.DialogResult = DialogResult.Cancel
                                 End Sub,
-                                Sub(Setting As Form) CType(Setting, frmSetting).cmdCancel.PerformClick())
+                                Sub(Setting As frmSetting) Setting.cmdCancel.PerformClick())
                          Main.btnSetting.PerformClick()
                          Assert.Equal(Root, CType(GetField(Main, "drSet"), SettingDataSet.tabSettingRow).RootFolder)
                      End Sub)

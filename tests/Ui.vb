@@ -63,6 +63,8 @@ Friend Module Ui
             End If
             Dim Given As Object = Answers.Peek()
             If TypeOf Given Is [Delegate] Then
+                ' A Sub for one kind of form waits until that form is the one open.
+                If Not Given.GetType().GetMethod("Invoke").GetParameters()(0).ParameterType.IsInstanceOfType(Box) Then Return
                 Answers.Dequeue()
                 CType(Given, [Delegate]).DynamicInvoke(Box)
             ElseIf IsMessage Then
